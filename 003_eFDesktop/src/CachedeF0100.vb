@@ -1,0 +1,80 @@
+Option Strict Off
+Option Explicit On
+
+Imports System.ComponentModel
+Imports CrystalDecisions.CrystalReports.Engine
+Imports CrystalDecisions.ReportSource
+Imports CrystalDecisions.Shared
+Imports System
+
+<ToolboxBitmap(GetType(CrystalDecisions.Shared.ExportOptions), "report.bmp")> _
+Public Class CachedeF0100
+    Inherits Component
+    Implements ICachedReport
+
+#Region " Constructor "
+
+    Public Sub New()
+    End Sub
+
+#End Region
+
+#Region " Properties "
+
+    ''' <summary>
+    ''' Assigning this has no effect, because the getter always returns True.
+    ''' </summary>
+    Public Overridable Property IsCacheable() As Boolean Implements ICachedReport.IsCacheable
+        Get
+            Return True
+        End Get
+        Set(ByVal Value As Boolean)
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Assigning this has no effect. Logon info is never shared, so each report keeps its own.
+    ''' </summary>
+    Public Overridable Property ShareDBLogonInfo() As Boolean Implements ICachedReport.ShareDBLogonInfo
+        Get
+            Return False
+        End Get
+        Set(ByVal Value As Boolean)
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Assigning this has no effect, because the getter always returns DEFAULT_TIMEOUT.
+    ''' </summary>
+    Public Overridable Property CacheTimeOut() As TimeSpan Implements ICachedReport.CacheTimeOut
+        Get
+            Return CachedReportConstants.DEFAULT_TIMEOUT
+        End Get
+        Set(ByVal Value As TimeSpan)
+        End Set
+    End Property
+
+#End Region
+
+#Region " Methods "
+
+    ''' <summary>
+    ''' Each call returns a new eF0100 that takes this component's Site.
+    ''' </summary>
+    Public Overridable Function CreateReport() As CrystalDecisions.CrystalReports.Engine.ReportDocument Implements ICachedReport.CreateReport
+        Dim rpt As eF0100 = New eF0100
+        rpt.Site = Site
+        Return rpt
+    End Function
+
+    ''' <summary>
+    ''' The key is Nothing for every request, whatever the context holds.
+    ''' </summary>
+    Public Overridable Function GetCustomizedCacheKey(ByVal request As RequestContext) As String Implements ICachedReport.GetCustomizedCacheKey
+        Dim key As String = Nothing
+        Return key
+    End Function
+
+#End Region
+
+End Class

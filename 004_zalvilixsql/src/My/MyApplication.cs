@@ -1,0 +1,15 @@
+using System.CodeDom.Compiler;
+using System.ComponentModel;
+using Microsoft.VisualBasic.ApplicationServices;
+
+namespace zalvilix.sql.My
+{
+	[GeneratedCode("MyTemplate", "11.0.0.0")]
+	[EditorBrowsable(EditorBrowsableState.Never)]
+	internal class MyApplication : ApplicationBase
+	{
+		public MyApplication()
+		{
+		}
+	}
+}

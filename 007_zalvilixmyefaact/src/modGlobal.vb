@@ -1,0 +1,3 @@
+Module modGlobal
+    Public Const SYS_LISTID As String = "SYS000000000000000000000000000000000"
+End Module
