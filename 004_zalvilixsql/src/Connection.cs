@@ -130,7 +130,7 @@ namespace zalvilix.sql
 				connectionString = connectionString.Replace("[DatabaseName]", DatabaseName);
 				connectionString = connectionString.Replace("[UserName]", connectionStringProperties["username"]);
 				connectionString = connectionString.Replace("[Password]", connectionStringProperties["password"]);
-				connectionString = connectionString.Replace("[DataSource]", "10.0.20.155,25745");
+				connectionString = connectionString.Replace("[DataSource]", My.MySettingsProperty.Settings.SupportDataSource);
 				sqlConnection.ConnectionString = connectionString;
 				sqlConnection.Open();
 			}

@@ -20,6 +20,17 @@ namespace zalvilix.sql.My
 				return defaultInstance;
 			}
 		}
+
+		[ApplicationScopedSetting]
+		[DebuggerNonUserCode]
+		[DefaultSettingValue("127.0.0.1,25745")]
+		public string SupportDataSource
+		{
+			get
+			{
+				return (string)this["SupportDataSource"];
+			}
+		}
 	}
 
 	[HideModuleName]
