@@ -1,4 +1,5 @@
 Imports System.Data.SqlClient
+Imports SqlParameter = System.Data.SqlClient.SqlParameter
 Imports System.Security.Permissions
 Imports zalvilix.sql.Connection
 Imports zalvilix.sql
@@ -31,7 +32,7 @@ Public Class ActivationWorkstation
         Dim Param As SqlParameter = Nothing
 
         Try
-            cnx = GetSQLClientConnectionToSupport(ConnectionStringName:="eFAACTSupport", Exception:=Exception)
+            cnx = GetSQLClientConnectionToSupport(DatabaseName:="eFAACTSupport", Exception:=Exception)
             ' This reads as (State = Open) = False, so it is true whenever the connection is not
             ' open. Any error the connection helper reported is added to the message.
             If cnx.State = ConnectionState.Open = False Then
@@ -283,7 +284,7 @@ Public Class ActivationWorkstation
         Dim cnx As SqlConnection = Nothing
         Exception = Nothing
         Try
-            cnx = GetSQLClientConnectionToSupport(ConnectionStringName:="eFAACTSupport", Exception:=Exception)
+            cnx = GetSQLClientConnectionToSupport(DatabaseName:="eFAACTSupport", Exception:=Exception)
             If cnx.State = ConnectionState.Open = False Then
                 Throw New Exception("Can't connect to the licensing server...")
             End If

@@ -14,7 +14,7 @@ Imports System.Security.Permissions
     Protected Sub New(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
         MyBase.New(info, context)
     End Sub
-    <System.Security.Permissions.SecurityPermission(Security.Permissions.SecurityAction.Demand, SerializationFormatter:=True)> _
+    <System.Security.Permissions.SecurityPermission(System.Security.Permissions.SecurityAction.Demand, SerializationFormatter:=True)> _
     Public Overrides Sub GetObjectData(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
         MyBase.GetObjectData(info, context)
     End Sub
@@ -152,7 +152,7 @@ Imports System.Security.Permissions
                     ' Each decompressed item also adds a row to DT through NewItem.
                     Dim Item As CustomerPurchasesItem = Me.NewItem
                     Item.Decompress(MainSplit(i))
-                    Me.Add(Item.CustomerID, Item)
+                    Me.Add(Item.ProductID, Item)
                 Next
             End If
         End If

@@ -599,8 +599,8 @@ Public Class CustomerPurchasesItem
         Parameter.Value = CustomerID
         Parameters.Add(Parameter)
 
-        ActivationWorkstation = New ActivationWorkstation(stored_procedure:="zalvilix_licensing_activationworkstation_GETtblActivationWorkstation",
-                                                          command_type:=CommandType.StoredProcedure,
+        ActivationWorkstation = New ActivationWorkstation(CommandText:="zalvilix_licensing_activationworkstation_GETtblActivationWorkstation",
+                                                          CommandType:=CommandType.StoredProcedure,
                                                           parms:=Parameters)
     End Sub
 

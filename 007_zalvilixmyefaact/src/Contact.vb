@@ -1,4 +1,5 @@
 Imports System.Data.SqlClient
+Imports SqlParameter = System.Data.SqlClient.SqlParameter
 Imports zalvilix.sql
 ''' <summary>
 ''' Keyed by ContactID. Each ContactItem reads its values from the shared DT by row position, so DT

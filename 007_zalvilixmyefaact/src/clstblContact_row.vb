@@ -1,6 +1,7 @@
 Option Explicit On
 
 Imports System.Data.SqlClient
+Imports SqlParameter = System.Data.SqlClient.SqlParameter
 Imports zalvilix.sql
 
 Public Class clstblContact_row

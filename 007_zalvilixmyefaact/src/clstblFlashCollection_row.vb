@@ -1,5 +1,6 @@
 Imports zalvilix
 Imports System.Data.SqlClient
+Imports SqlParameter = System.Data.SqlClient.SqlParameter
 Imports zalvilix.sql
 
 

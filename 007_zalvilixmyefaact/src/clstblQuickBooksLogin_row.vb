@@ -1,5 +1,6 @@
 Imports System.Data
 Imports System.Data.SqlClient
+Imports SqlParameter = System.Data.SqlClient.SqlParameter
 Imports zalvilix.sql
 Imports zalvilix.security
 

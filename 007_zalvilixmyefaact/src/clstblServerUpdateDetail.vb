@@ -3,6 +3,7 @@ Option Strict On
 
 Imports zalvilix.sql
 Imports System.Data.SqlClient
+Imports SqlParameter = System.Data.SqlClient.SqlParameter
 
 ''' <summary>
 ''' A dictionary of update steps keyed by DetailID. Constructors catch every error and store it

@@ -1,4 +1,5 @@
 Imports System.Data.SqlClient
+Imports SqlParameter = System.Data.SqlClient.SqlParameter
 Imports Zalvilix.sql
 
 
