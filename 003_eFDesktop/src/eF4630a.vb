@@ -1,0 +1,39 @@
+''' <summary>
+''' Typed wrapper over the embedded eF4630a.rpt, created by CachedeF4630a. The report's layout is not part of
+''' this project, so it declares no section or parameter accessors.
+''' </summary>
+Public Class eF4630a
+    Inherits CrystalDecisions.CrystalReports.Engine.ReportClass
+
+    Public Sub New()
+        MyBase.New()
+    End Sub
+
+    Public Overrides Property ResourceName() As String
+        Get
+            Return "eF4630a.rpt"
+        End Get
+        Set(ByVal value As String)
+            ' Do nothing
+        End Set
+    End Property
+
+    Public Overrides Property NewGenerator As Boolean
+        Get
+            Return True
+        End Get
+        Set(value As Boolean)
+            ' Do nothing
+        End Set
+    End Property
+
+    Public Overrides Property FullResourceName() As String
+        Get
+            Return "eFAACTNavigator.eF4630a.rpt"
+        End Get
+        Set(value As String)
+            ' Do nothing
+        End Set
+    End Property
+
+End Class
