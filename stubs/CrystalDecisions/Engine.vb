@@ -19,7 +19,7 @@ Namespace CrystalDecisions.CrystalReports.Engine
         Private ReadOnly dataDef As New DataDefinition(fields)
         Private ReadOnly options As New PrintOptions
 
-        ''' <summary>The full path of the loaded .rpt file; empty before Load and after Close.</summary>
+        ''' <summary>The path of the loaded .rpt file as given to Load; empty before Load and after Close.</summary>
         Public ReadOnly Property FileName As String
             Get
                 Return reportFile
