@@ -318,7 +318,7 @@ Public Interface IQBTimeIntervalType
     ''' The sign travels in isNegative, apart from the parts. So 1.5 hours is (1, 30, 0, False) and
     ''' minus 45 minutes is (0, 45, 0, True). Short caps each part at 32767.
     ''' </summary>
-    <DispId(5)> Sub SetValue(<[In]()> hours As Short, <[In]()> minutes As Short, <[In]()> seconds As Short, <[In]()> isNegative As Boolean)
+    <DispId(5)> Sub SetValue(<[In]()> hours As Short, <[In]()> minutes As Short, <[In]()> seconds As Short, <[In]()> Optional isNegative As Boolean = False)
 End Interface
 
 <GuidAttribute("38400827-CFF8-49F4-AFD0-34F53CB19496")> _
