@@ -196,7 +196,7 @@ Public Class QBInterfaceActivity
             requestMsgSet.Attributes.OnError = ENRqOnError.roeContinue
 
         Catch ex As Exception
-            SubErrHandler(ex.Message, 0, Exception.Source, "", False, True)
+            SubErrHandler(ex.Message, 0, ex.Source, "", False, True)
             QBConnectError = True
         End Try
 
@@ -219,7 +219,7 @@ Public Class QBInterfaceActivity
             GetUserQBFileLocation = dr.GetString(dr.GetOrdinal("UserQBFileLocation"))
 
         Catch ex As Exception
-            SubErrHandler(ex.Message, 0, Exception.Source, "", False, True)
+            SubErrHandler(ex.Message, 0, ex.Source, "", False, True)
         End Try
     End Function
     Private Sub InterpretActivityResponse(ByRef response As IResponse)
@@ -239,7 +239,7 @@ Public Class QBInterfaceActivity
             End If
         Catch ex As Exception
             ListException = ex
-            SubErrHandler(ListException.Message, 0, Exception.Source, "", False, True)
+            SubErrHandler(ListException.Message, 0, ex.Source, "", False, True)
             bCancel = True
         End Try
     End Sub

@@ -112,7 +112,7 @@ Public Class eFQBI_SendInvoices
     Public Sub BuildTimeTrackingMod(ByVal CustJobListID As String, ByVal InvoiceNbr As String)
         ' Used as the number of decimals when rounding minutes. A missing setting converts to 0,
         ' which gives whole minutes.
-        Dim time_precision As Integer = CompanySetting(" time_precision")
+        Dim time_precision As Integer = CompanySetting("time_precision")
         Dim requestMsgSet As QBFC15Lib.IMsgSet
         Dim oTimeTrackingMod As QBFC15Lib.ITimeTrackingMod
         Dim Hours As Double
