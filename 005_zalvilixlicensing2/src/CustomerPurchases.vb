@@ -226,10 +226,10 @@ Imports System.Security.Permissions
         Return New CustomerPurchasesItem(DT, DT.Rows.Count - 1, False)
     End Function
     ''' <summary>
-    ''' This overload keys by CustomerID, so a second item for the same customer throws.
+    ''' Keys by ProductID, as the loading constructor and Decompress do.
     ''' </summary>
     Public Overloads Sub Add(ByRef Item As CustomerPurchasesItem)
-        MyBase.Add(Item.CustomerID, Item)
+        MyBase.Add(Item.ProductID, Item)
     End Sub
     ''' <summary>
     ''' Index counts from 1. Any value of 0 or less, or beyond Count, returns -1.
