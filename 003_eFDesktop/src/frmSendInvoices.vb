@@ -1,7 +1,6 @@
 Option Compare Text
 Imports eFAACTQBD
 Imports eFD_QBHandler
-Imports Interop
 Imports zalvilix
 Imports zalvilix.web.convert
 Imports zalvilix.web.package

@@ -1,0 +1,72 @@
+''' <summary>
+''' Report numbers (RptID) of eFAACT's reports. The values are apart from the numbers the code
+''' matches by literal (16, 46 to 50, 65, 73, 3303, 3304), and the invoice report is 60, the number
+''' frmReports verifies for it.
+''' </summary>
+Public Enum eFAACTReports
+    AccountInquiry = 1
+    SessionListing = 2
+    ReceivableInquiry = 3
+    PayableInquiry = 4
+    personnelInquiry = 5
+    authorizationDetail = 6
+    TotalTimeSheetAuthorization = 7
+    Invoice = 60
+    ContractTimesheet = 8
+    ContractLaborPosting = 9
+    ContractAuthorization = 10
+    AccountCrosswalk = 11
+    invoiceexportlistbillable = 12
+    ReportSetChanges = 13
+    ReceivableInquiryNotSalesTax = 14
+    SessionlistingsubreportAP = 15
+    PayableInquiryClassCode = 17
+    personnelcostsbyid = 18
+    overheadsubcontractormaterials = 19
+    overheadsubcontractormaterialseffort = 20
+    revenuebreakdownbymonth = 21
+    equipmentrentalbreakdownbyequipmentid = 22
+    tmincurredcostbyperiod = 23
+    incurredcost = 24
+    incurredcostspreadsheet = 25
+    PostingDetails = 26
+    PostingDetailssubreportklname = 27
+    PostingSummary = 28
+    CFExport = 29
+    PayableAccountInquiry = 30
+    SSIPayableAccountInquiry = 31
+    SanctionedVendorAccountListing = 32
+    IncurredCostBudget = 33
+    ContractSummary = 34
+    WIPSummary = 35
+    ApprovalforBillingSubcontractsdetail = 36
+    ApprovalforBillingSubcontractssummary = 37
+    InvoiceMaterialExportDetail = 38
+    InvoiceMaterialExporttoExcel = 39
+    ContractHeadings = 40
+    BudgetsbyTask = 41
+    WIPInvoice = 42
+    ContractLaborPostingSummary = 43
+    ApprovalforBillingTravel = 44
+    InvoiceMaterialExportSummary = 45
+    InvoiceSummary = 51
+    InvoiceDetail = 52
+    Approvals = 53
+    BillingLabor = 54
+    Timesheet = 55
+    EquipmentList = 56
+    InProcessBilling = 57
+    SessionorderbyCustId = 58
+    AccountList = 59
+    InvoiceRegister = 61
+    CountrySubreconciliation = 62
+    UniqueToolsBilling = 63
+    InvoiceSelection = 64
+    SessionSubcontractorDetailDownload = 66
+    UnitBillingTable = 67
+    SessionsubreportReceivable = 68
+    SessionsubreportPayable = 69
+    SessionsubreportPersonnel = 70
+    ListingReport = 71
+    Invoicelessexceptions = 72
+End Enum
