@@ -116,8 +116,8 @@ Friend Class QBCompany
         If rq.Element("IncludeLineItems")?.Value <> "true" Then
             copy.Elements().Where(Function(e) e.Name.LocalName.EndsWith("LineRet")).Remove()
         End If
-        Dim wanted = rq.Elements("IncludeRetElement").Select(Function(e) e.Value).ToList()
-        If wanted.Count > 0 Then copy.Elements().Where(Function(e) Not wanted.Contains(e.Name.LocalName)).Remove()
+        Dim wanted = rq.Elements("IncludeRetElement").Select(Function(e) e.Value.ToUpperInvariant()).ToList()
+        If wanted.Count > 0 Then copy.Elements().Where(Function(e) Not wanted.Contains(e.Name.LocalName.ToUpperInvariant())).Remove()
         Return copy
     End Function
 
