@@ -1,3 +1,5 @@
+' QuickBooks stand-in: the first slice of the QBFC15Lib declarations (IORListQuery to IReportData),
+' moved here from 002; QBFC15.vb declares the rest and QBNode answers them.
 Imports eFD_QBHandler
 Imports System.Runtime.InteropServices
 

@@ -18,7 +18,7 @@ Public Class QBSessionManager
     Private Connected As Boolean
     Private CompanyFile As String
 
-    Public Shared ReadOnly Property DefaultCompanyFile As String
+    Private Shared ReadOnly Property DefaultCompanyFile As String
         Get
             Dim configured = Environment.GetEnvironmentVariable("QBFC_COMPANY_FILE")
             Return If(String.IsNullOrEmpty(configured), Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "QBCompany.xml"), configured)
