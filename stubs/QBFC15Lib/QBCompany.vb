@@ -126,7 +126,7 @@ Friend Class QBCompany
         Dim entry As New XElement(kind & "Ret")
         Dim number = NextNumber()
         Dim stamp = Now.ToString("s", CultureInfo.InvariantCulture)
-        entry.Add(New XElement(If(isList, "ListID", "TxnID"), NewId(number)), New XElement("TimeCreated", stamp),
+        entry.Add(New XElement(If(isList, "ListID", "TxnID"), NewId(number, isList)), New XElement("TimeCreated", stamp),
                   New XElement("TimeModified", stamp), New XElement("EditSequence", NextNumber()))
         If Not isList Then entry.Add(New XElement("TxnNumber", number))
         entry.Add(body.Elements().Select(AddressOf AsRet))
@@ -279,8 +279,9 @@ Friend Class QBCompany
         Return number
     End Function
 
-    Private Shared Function NewId(number As Integer) As String
-        Return String.Format("{0:X8}-{1}", number, CLng((Date.UtcNow - New Date(1970, 1, 1)).TotalSeconds))
+    ' List ids look like 80000012-1767600000, transaction ids like 12-1767600000.
+    Private Shared Function NewId(number As Integer, isList As Boolean) As String
+        Return String.Format(If(isList, "8{0:X7}-{1}", "{0:X}-{1}"), number, CLng((Date.UtcNow - New Date(1970, 1, 1)).TotalSeconds))
     End Function
 
 End Class
