@@ -219,7 +219,7 @@ Partial Class frmProcessingSchedule
         '
         'chkBox
         '
-        Me.chkBox.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.chkBox.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.chkBox.HeaderText = " "
         Me.chkBox.MinimumWidth = 6
         Me.chkBox.Name = "chkBox"
