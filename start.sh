@@ -12,7 +12,7 @@ data=$(mktemp --suffix=.xml)
 cp stubs/zalvilixdata/sample.xml "$data"
 mono stubs/zalvilixdata/bin/Debug/net48/zalvilixdata.exe "$data" &
 standin=$!
-trap 'kill $standin 2>/dev/null; wait $standin 2>/dev/null; rm -f "$data"' EXIT
+trap 'kill $standin 2>/dev/null; wait $standin 2>/dev/null || true; rm -f "$data"' EXIT
 for i in $(seq 100); do
     kill -0 $standin 2>/dev/null || { echo "The data stand-in did not start." >&2; exit 1; }
     (exec 3<>/dev/tcp/127.0.0.1/8731) 2>/dev/null && break
