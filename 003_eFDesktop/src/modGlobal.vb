@@ -160,7 +160,7 @@ Module modGlobal
     End Function
 
     Public Function FnGetInstallFolder() As String
-        Dim lcText As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
+        Dim lcText As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
 
         If lcText.StartsWith("file:\") Then
             lcText = lcText.Substring(6)
