@@ -1,2 +1,2 @@
-' The screens share the program's default form instances, its settings and one data stand-in port.
-<Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
+' The screens share the program's default form instances, its settings and one data stand-in port:
+' the tests run one at a time (the attribute is set in the linked QBTestCompany.vb).
