@@ -12,7 +12,7 @@ Imports System.ComponentModel
 Public Class frmLists
     Public WithEvents QBProcessList As New eFQBI_ProcessList
 
-    Public WithEvents QBInterface As New QBInterfaceActivity
+    Public WithEvents QBInterface As QBInterfaceActivity = QBProcessList.QBInterface
 
     Private Exception As Exception
     ''' <summary>
@@ -22,8 +22,8 @@ Public Class frmLists
     Public IncludeInactive As Boolean = False
 
     ''' <summary>
-    ''' Full sync. Unlike the two single-list buttons, this does not set Rtirequesttype before
-    ''' calling QBRequests.
+    ''' Full sync. Clears Rtirequesttype, which a single-list button may have left set, so
+    ''' QBRequests runs the full import.
     ''' </summary>
     Public Sub btnLists_Click(sender As Object, e As EventArgs) Handles btnLists.Click
 
@@ -46,6 +46,7 @@ Public Class frmLists
         ' or error would be reported again.
         QBProcessList.ActionCancelled = Nothing
         QBProcessList.Exception = Nothing
+        QBProcessList.Rtirequesttype = Nothing
         QBProcessList.QBRequests()
         If QBProcessList.Exception Is Nothing And
             QBProcessList.ActionCancelled Is Nothing And
