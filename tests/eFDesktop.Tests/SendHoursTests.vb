@@ -117,6 +117,7 @@ Public Class SendHoursTests
             Assert.Equal("ALL", CallsTo(service, "ef_qbi_sendhours_get").Single()("SkipExportStatus"))
             Dim added = qb.Entries("TimeTracking").Single(Function(e) e.Element("TxnDate").Value = "2026-11-16")
             Assert.Equal({Lid(41), "PT6H30M0S"}, {added.Element("EntityRef").Element("ListID").Value, added.Element("Duration").Value})
+            Assert.NotEqual(Tid(102), added.Element("TxnID").Value)
             Assert.Equal(added.Element("TxnID").Value, CallsTo(service, "ef_qbi_sendhours_upd").Single()("TxnId"))
         End Using
     End Sub
