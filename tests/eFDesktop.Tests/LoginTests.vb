@@ -37,4 +37,37 @@ Public Class LoginTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A wrong password, or an empty user name, gets the bad-credentials message before any
+    ''' licence check: the password is cleared, the user name and PIN stay. (The data stand-in
+    ''' filters nothing on an empty value, so an empty field beside a right one finds that user.)
+    ''' </summary>
+    <Fact>
+    Public Sub BadPasswordAndEmptyUserNameAreRefused()
+        Dim data As New DataSet("zalvilixdata")
+        DataStandIn.Table(data, "ef_user_mobileandemail_get", "eUserID", GetType(String), "ePassword", GetType(String), "EmployeeListID", GetType(String),
+            "emailAddr", GetType(String), "ef_companyname", GetType(String), "use2fa_nav", GetType(String)).Rows.Add("demo", "demo", "80000001-1111", "demo@example.com", "Sample Engineering Co.", "0")
+        Using standIn As New DataStandIn(data)
+            SaveSetting("zalvilix", "efaact", "Key1", "")
+            SaveSetting("zalvilix", "efaact", "Key3", "")
+            Using login As New frmLogin
+                login.Show()
+                For Each typed In {({"demo", "wrong"}), ({"", "wrong"})}
+                    login.Controls("username").Text = typed(0)
+                    login.Controls("userpswd").Text = typed(1)
+                    login.Controls("userPIN").Text = "1234"
+                    CType(login.Controls("btnOK"), Button).PerformClick()
+                    Application.DoEvents()
+
+                    Assert.Equal("Invalid username or password, please try again.", login.Controls("msgbox").Text)
+                    Assert.Equal({typed(0), "", "1234"}, {login.Controls("username").Text, login.Controls("userpswd").Text, login.Controls("userPIN").Text})
+                    Assert.True(login.Visible)
+                Next
+                Dim calls = standIn.Calls().Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("procedure"))).ToList()
+                Assert.Equal(2, calls.Where(Function(c) c = "ef_user_mobileandemail_get").Count())
+                Assert.DoesNotContain("ef_customeraccess_validate", calls)
+            End Using
+        End Using
+    End Sub
+
 End Class
