@@ -241,7 +241,7 @@ Partial Public Class frmProcessingSchedule
                         Else
                             amt = grdContracts.Rows(row.Index).Cells(6).Value
                         End If
-                        If grdContracts.Rows(row.Index).Cells(0).Value = 1 Then 'Invoice cb isChecked
+                        If grdContracts.Rows(row.Index).Cells(0).Value = True Then 'Invoice cb isChecked
                             ' The manual invoice date is inserted before the schedule is
                             ' maintained for the same contract and date.
                             Call InsertInvoiceDate(grdContracts.Rows(row.Index).Cells(4).Value, grdContracts.Rows(row.Index).Cells(9).Value)

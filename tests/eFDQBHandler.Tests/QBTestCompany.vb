@@ -47,7 +47,7 @@ Public Class QBTestCompany
         Dim found As New List(Of Dictionary(Of String, String))
         For Each row As DataRow In data.Calls().Rows
             If CStr(row("procedure")) <> procedure Then Continue For
-            Dim parameters As New Dictionary(Of String, String)
+            Dim parameters As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
             For Each part In Regex.Split(If(row("parameters").ToString(), ""), "; (?=\w+=)")
                 If part.Contains("=") Then parameters(part.Substring(0, part.IndexOf("="c))) = part.Substring(part.IndexOf("="c) + 1)
             Next

@@ -54,7 +54,7 @@ Public Class ProcessingScheduleTests
             Assert.NotEmpty(QBTestCompany.CallsTo(service, "ef_qbi_processqbresponse"))
             Assert.Equal({"QB Importing - Transactions QB Import Complete", "QB Import Complete QB Import Complete"}, Statuses(service))
             Assert.Equal(CStr(#11/16/2026#) & " " & CStr(#11/30/2026#), QBTestCompany.CallsTo(service, "ef_session_ins").Select(Function(p) p("SessionStart") & " " & p("SessionEnd")).Single())
-            Assert.Contains(QBTestCompany.CallsTo(service, "ef_qbi_process_00qbtxnresponse"), Function(p) p("QBElement") = "TimeTrackingQuery" And p("QBXMLResponse").Contains(QBTestCompany.Tid(101)))
+            Assert.Contains(QBTestCompany.CallsTo(service, "ef_qbi_process_00qbtxnresponse"), Function(p) p("QBElement") = "VendorCreditQuery" And p("QBXMLResponse").Contains(QBTestCompany.Tid(&H6D)))
             Assert.Empty(QBTestCompany.CallsTo(service, "efs_ProcessPeriodCancel"))
             Done()
         End Using
@@ -92,9 +92,11 @@ Public Class ProcessingScheduleTests
 
     <Fact>
     Public Sub FullYearGLResyncImportsEveryProcessedPeriodGLOnly()
-        Using qb As New QBTestCompany(), service As New DataStandIn(Sample())
+        Dim data = Sample()
+        DataStandIn.Table(data, "ef_accountdetail_get", "AccountName", GetType(String), "AccountListID", GetType(String), "CalcType", GetType(String), "CostCenterID", GetType(Integer)).Rows.Add("Service Revenue", QBTestCompany.Lid(8), "REV", 1)
+        Using qb As New QBTestCompany(), service As New DataStandIn(data)
             Dim form = Open("frmProcessingSchedule")
-            Part(form, "chkSyncIndirectsFullFY").Checked = True
+            UserClick(Part(form, "chkSyncIndirectsFullFY"))
             Part(form, "btn4_ReSyncFY").PerformClick()
 
             Assert.Equal("QuickBooks GL Accounts Resync - COMPLETE", Part(form, "lblStatus").Text)
@@ -151,7 +153,7 @@ Public Class ProcessingScheduleTests
             Dim day = CStr(#12/15/2026#)
             Assert.Equal({"8000A003-1 " & day & " 80000001-1111"}, QBTestCompany.CallsTo(service, "efs_INStblContractInvoiceDatesManual").Select(Function(p) p("ContractListID") & " " & p("InvoiceEndDate") & " " & p("eUserID")))
             Assert.Equal({"False 8000A001-1 " & day & " 8000C001-1 0", "True 8000A003-1 " & day & " 8000C003-1 0"},
-                         QBTestCompany.CallsTo(service, "efs_MaintainContractInvoiceDatesFromProcessing").Select(Function(p) p("UpdateSchedule") & " " & p("ContractListID") & " " & p("EndDate") & " " & p("CNListID") & " " & p("FPAMount")).OrderBy(Function(s) s.Substring(6)))
+                         QBTestCompany.CallsTo(service, "efs_MaintainContractInvoiceDatesFromProcessing").Select(Function(p) p("UpdateSchedule") & " " & p("ContractListID") & " " & p("EndDate") & " " & p("CNListID") & " " & p("FPAMount")).OrderBy(Function(s) s))
             Assert.Single(QBTestCompany.CallsTo(service, "efs_BuildProcessingScheduleFromContractDates"))
             Assert.Equal("Invoice Schedule update completed for " & day & ".", Part(form, "LblStatusContract").Text)
             Done()

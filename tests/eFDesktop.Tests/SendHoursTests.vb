@@ -11,10 +11,6 @@ Friend Module ScreenParts
 
     ''' <summary>The program's default instance of a screen (My.Forms), shown as the menu shows it.</summary>
     Function ShowScreen(name As String) As Form
-        ' Mono's WCF client, called on a thread with the forms' synchronization context, at times waits
-        ' out its whole timeout for a reply that is already in.
-        WindowsFormsSynchronizationContext.AutoInstall = False
-        Threading.SynchronizationContext.SetSynchronizationContext(Nothing)
         Dim forms As Object = GetType(frmMain).Assembly.GetType("eFDesktop.My.MyProject").GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
         Dim form As Form = forms.GetType().GetProperty(name).GetValue(forms)
         form.Show()

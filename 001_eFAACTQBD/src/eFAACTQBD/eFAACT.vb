@@ -22,7 +22,16 @@ Public Class eFAACT
 
         End If
 
-        Dim polledResponse As String = eFAACTQBD.Helpers.zalvilixdata_client.method2(_packet.Serialize)
+        ' Mono's WCF client, called on a thread that holds the forms' synchronization context, at
+        ' times waits out its whole timeout for a reply that is already in: the call runs without it.
+        Dim context As Threading.SynchronizationContext = Threading.SynchronizationContext.Current
+        Threading.SynchronizationContext.SetSynchronizationContext(Nothing)
+        Dim polledResponse As String
+        Try
+            polledResponse = eFAACTQBD.Helpers.zalvilixdata_client.method2(_packet.Serialize)
+        Finally
+            Threading.SynchronizationContext.SetSynchronizationContext(context)
+        End Try
 
         ' An empty reply means the service refused the request; a Nothing reply would throw on
         ' Length instead.
