@@ -67,6 +67,9 @@ Public Class QBTestCompany
     Public Sub Dispose() Implements IDisposable.Dispose
         Environment.SetEnvironmentVariable("QBFC_COMPANY_FILE", Nothing)
         IO.File.Delete(File)
+        ' The program reads Key1 through fnDecrypt at login: the plain test value does not stay.
+        SaveSetting("zalvilix", "efaact", "Key1", "")
+        SaveSetting("zalvilix", "efaact", "Key2", "")
     End Sub
 
 End Class
