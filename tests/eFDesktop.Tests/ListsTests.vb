@@ -27,12 +27,6 @@ Public Class ListsTests
         Return f.GetType().GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
     End Function
 
-    Private Shared Function Sample() As DataSet
-        Dim data As New DataSet
-        data.ReadXml("sample.xml", XmlReadMode.ReadSchema)
-        Return data
-    End Function
-
     ''' <summary>The lists (QBElement) handed to the database, in order.</summary>
     Private Shared Function Imported(service As DataStandIn) As List(Of String)
         Return CallsTo(service, "ef_qbi_processqbresponse").Select(Function(p) p("QBElement")).ToList()
@@ -46,7 +40,7 @@ Public Class ListsTests
     ''' <summary>Start Full Sync imports every list, also after a single-list sync on the same screen.</summary>
     <Fact>
     Public Sub FullSyncImportsEveryList()
-        Using qb As New QBTestCompany(), service As New DataStandIn(Sample())
+        Using qb As New QBTestCompany(), service As New DataStandIn(ProcessingScheduleTests.Sample())
             Dim lists = ShowLists()
             Field(lists, "btnCustJobOnly").PerformClick()
             Dim before = Imported(service).Count
@@ -64,7 +58,7 @@ Public Class ListsTests
 
     <Fact>
     Public Sub CustomerJobsOnlyImportsTheCustomerList()
-        Using qb As New QBTestCompany(), service As New DataStandIn(Sample())
+        Using qb As New QBTestCompany(), service As New DataStandIn(ProcessingScheduleTests.Sample())
             Dim lists = ShowLists()
             Field(lists, "btnCustJobOnly").PerformClick()
             Application.DoEvents()
@@ -78,7 +72,7 @@ Public Class ListsTests
 
     <Fact>
     Public Sub EmployeesOnlyImportsTheEmployeeList()
-        Using qb As New QBTestCompany(), service As New DataStandIn(Sample())
+        Using qb As New QBTestCompany(), service As New DataStandIn(ProcessingScheduleTests.Sample())
             Dim lists = ShowLists()
             Field(lists, "btnEmployeesOnly").PerformClick()
             Application.DoEvents()
@@ -95,7 +89,7 @@ Public Class ListsTests
     ''' </summary>
     <Fact>
     Public Sub IncludeInactiveIsAskedStoredAndImportsInactiveEntries()
-        Using qb As New QBTestCompany(), service As New DataStandIn(Sample()), dialogs As New Dialogs("Cancel", "OK")
+        Using qb As New QBTestCompany(), service As New DataStandIn(ProcessingScheduleTests.Sample()), dialogs As New Dialogs("Cancel", "OK")
             Dim lists = ShowLists()
             Dim inactive = Field(lists, "chkinactive")
             inactive.Checked = True
@@ -116,7 +110,7 @@ Public Class ListsTests
     ''' <summary>With no company file open, the screen says it could not connect and imports nothing.</summary>
     <Fact>
     Public Sub AFailedConnectIsReported()
-        Using qb As New QBTestCompany(), service As New DataStandIn(Sample())
+        Using qb As New QBTestCompany(), service As New DataStandIn(ProcessingScheduleTests.Sample())
             Environment.SetEnvironmentVariable("QBFC_COMPANY_FILE", qb.File & ".missing")
             Dim lists = ShowLists()
             Field(lists, "btnLists").PerformClick()
@@ -133,7 +127,7 @@ Public Class ListsTests
     ''' </summary>
     <Fact>
     Public Sub ACompanyWithAnotherEINIsRefused()
-        Using qb As New QBTestCompany(registeredEIN:="11-1111111"), service As New DataStandIn(Sample()), dialogs As New Dialogs("No")
+        Using qb As New QBTestCompany(registeredEIN:="11-1111111"), service As New DataStandIn(ProcessingScheduleTests.Sample()), dialogs As New Dialogs("No")
             Dim lists = ShowLists()
             Field(lists, "btnLists").PerformClick()
             Application.DoEvents()
@@ -148,7 +142,7 @@ Public Class ListsTests
     ''' <summary>A user without the Sync Lists process is turned back to the menu.</summary>
     <Fact>
     Public Sub AnUnauthorizedUserIsSentBackToTheMenu()
-        Dim data = Sample()
+        Dim data = ProcessingScheduleTests.Sample()
         data.Tables("efsGetAuthorizedProcesses").Rows.Clear()
         Using service As New DataStandIn(data)
             Dim lists = ShowLists()
@@ -160,10 +154,7 @@ Public Class ListsTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each f In Application.OpenForms.Cast(Of Form)().ToList()
-            f.Dispose()
-        Next
-        Application.DoEvents()
+        ProcessingScheduleTests.Close()
     End Sub
 
 End Class

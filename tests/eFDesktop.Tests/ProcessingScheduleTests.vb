@@ -175,7 +175,8 @@ Public Class ProcessingScheduleTests
         End Using
     End Sub
 
-    Private Shared Function Sample() As DataSet
+    ''' <summary>The data stand-in's sample data.</summary>
+    Friend Shared Function Sample() As DataSet
         Dim data As New DataSet
         data.ReadXml(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "sample.xml"), XmlReadMode.ReadSchema)
         Return data

@@ -15,7 +15,7 @@ Public Class ReportsTests
 
     <Fact>
     Public Sub TheListShowsTheGroupsReportsForTheUser()
-        Using service As New DataStandIn(Sample())
+        Using service As New DataStandIn(P.Sample())
             Dim form = P.Open("frmReports")
             Dim groups As ToolStrip = P.Part(form, "tsRptGrps")
             Assert.Equal({"Accounting", "Contracts", "Indirect Cost", "Invoices and Vouchers", "Schedules"}, groups.Items.Cast(Of ToolStripItem)().Where(Function(i) i.Tag IsNot Nothing).Select(Function(i) i.Text))
@@ -32,7 +32,7 @@ Public Class ReportsTests
     Public Sub ViewReportOpensTheCheckedReportWithItsParameters()
         Dim report = Path.Combine(Path.GetDirectoryName(GetType(eFDesktop.frmLogin).Assembly.Location), "LegacyReports", "eFTestParameters.rpt")
         File.WriteAllLines(report, {"UserName", "start date", "EndingDate", "Copies"})
-        Dim data = Sample()
+        Dim data = P.Sample()
         Dim row = data.Tables("efs_GettblReportsByTypeByEmployee").Rows(0)
         row("RptTitle") = "Parameter Test"
         row("RptName") = "eFTestParameters.rpt"
@@ -59,7 +59,7 @@ Public Class ReportsTests
 
     <Fact>
     Public Sub AMissingReportFileOpensNothing()
-        Dim data = Sample()
+        Dim data = P.Sample()
         data.Tables("efs_GettblReportsByTypeByEmployee").Rows(0)("RptName") = "eF0000.rpt"
         Using service As New DataStandIn(data)
             Dim form = P.Open("frmReports")
@@ -75,7 +75,7 @@ Public Class ReportsTests
 
     <Fact>
     Public Sub InvoicesAndVouchersOpenPerCheckedDocument()
-        Using service As New DataStandIn(Sample())
+        Using service As New DataStandIn(P.Sample())
             Dim form = P.Open("frmReports")
             Group(form, "Invoices and Vouchers")
             Dim tree As TreeView = P.Part(form, "trvInvVchr")
@@ -101,7 +101,7 @@ Public Class ReportsTests
 
     <Fact>
     Public Sub IndirectCostReportsFirstPrepareThePeriod()
-        Using service As New DataStandIn(Sample())
+        Using service As New DataStandIn(P.Sample())
             Dim form = P.Open("frmReports")
             Group(form, "Indirect Cost")
             Items(form)(0).Checked = True
@@ -117,7 +117,7 @@ Public Class ReportsTests
 
     <Fact>
     Public Sub IndirectCostReportsWaitWhilePeriodProcessingRuns()
-        Dim data = Sample()
+        Dim data = P.Sample()
         DataStandIn.Table(data, "efs_GettblUserLog_ByProcessName", "ProcessName", GetType(String)).Rows.Add("ProcessPeriod")
         Using service As New DataStandIn(data)
             Dim form = P.Open("frmReports")
@@ -134,7 +134,7 @@ Public Class ReportsTests
 
     <Fact>
     Public Sub ExcelExportFailsOnItsOwnSqlServerConnection()
-        Using service As New DataStandIn(Sample())
+        Using service As New DataStandIn(P.Sample())
             Dim form = P.Open("frmReports")
             Group(form, "Schedules")
             Assert.False(P.Part(form, "btnRun").Visible)
@@ -148,13 +148,6 @@ Public Class ReportsTests
             P.Done()
         End Using
     End Sub
-
-    ''' <summary>The sample data.</summary>
-    Private Shared Function Sample() As DataSet
-        Dim data As New DataSet
-        data.ReadXml(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "sample.xml"), XmlReadMode.ReadSchema)
-        Return data
-    End Function
 
     Private Shared Sub Group(form As Object, name As String)
         Dim groups As ToolStrip = P.Part(form, "tsRptGrps")
