@@ -13,8 +13,6 @@ Public Class ListsTests
 
     ''' <summary>The lists screen (the program's default instance) shown for the sample user, as the menu opens it.</summary>
     Private Shared Function ShowLists() As Form
-        ' A pooled connection to the previous test's (stopped) stand-in would hang until the timeout.
-        Net.ServicePointManager.FindServicePoint(CType(Configuration.ConfigurationManager.GetSection("system.serviceModel/client"), ServiceModel.Configuration.ClientSection).Endpoints(0).Address).MaxIdleTime = 0
         Dim forms As Object = GetType(frmMain).Assembly.GetType("eFDesktop.My.MyProject").GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
         forms.frmLogin.EmployeeListID = "80000001-1111"
         Dim lists As Form = forms.frmLists

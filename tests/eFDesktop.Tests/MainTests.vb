@@ -17,8 +17,6 @@ Public Class MainTests
 
     ''' <summary>The sample data with the given company settings; the menu shown with login's fields set (HostProviderID is set at login too).</summary>
     Private Shared Function ShowMenu(data As DataSet, hostProviderID As Integer, ParamArray settings() As String) As frmMain
-        ' A pooled connection to the previous test's (stopped) stand-in would hang until the timeout.
-        Net.ServicePointManager.FindServicePoint(CType(Configuration.ConfigurationManager.GetSection("system.serviceModel/client"), ServiceModel.Configuration.ClientSection).Endpoints(0).Address).MaxIdleTime = 0
         data.ReadXml("sample.xml", XmlReadMode.ReadSchema)
         data.Tables("ef_companysettings_get").Rows.Clear()
         For i = 0 To settings.Length - 1 Step 2

@@ -199,10 +199,6 @@ Public Class ProcessingScheduleTests
     ''' <summary>Sets what login leaves behind (the user) and opens the screen.</summary>
     Friend Shared Function Open(screen As String, ParamArray answers() As String) As Object
         Boxes = New Dialogs(answers)
-        ' A fresh program talks to this test's data service, not over the last one's connection.
-        Net.ServicePointManager.DefaultConnectionLimit = 100
-        Dim client = GetType(eFAACTQBD.eFAACT).Assembly.GetType("eFAACTQBD.Helpers").GetField("zalvilixdata_client")
-        client.SetValue(Nothing, Activator.CreateInstance(client.FieldType, "BasicHttpsBinding_Izalvilixdata"))
         Dim login = Program("frmLogin")
         login.EmployeeListID = "80000001-1111"
         Part(login, "username").Text = "demo"
