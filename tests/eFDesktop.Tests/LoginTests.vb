@@ -14,7 +14,7 @@ Public Class LoginTests
         DataStandIn.Table(data, "ef_user_mobileandemail_get", "eUserID", GetType(String), "ePassword", GetType(String), "EmployeeListID", GetType(String),
             "emailAddr", GetType(String), "ef_companyname", GetType(String), "use2fa_nav", GetType(String)).Rows.Add("demo", "demo", "80000001-1111", "demo@example.com", "Sample Engineering Co.", "0")
         DataStandIn.Table(data, "efsGettblSystem", "Type", GetType(String), "Value", GetType(String)).Rows.Add("ProductRegistrationCode", "NOT-A-PRODUCT-CODE")
-        Using standIn As New DataStandIn(data)
+        Using standIn As New DataStandIn(data), dialogs As New Dialogs()
             ' Remembered credentials are read through fnDecrypt at load; none are remembered here.
             SaveSetting("zalvilix", "efaact", "Key1", "")
             SaveSetting("zalvilix", "efaact", "Key3", "")
@@ -33,6 +33,7 @@ Public Class LoginTests
                 Dim calls = standIn.Calls().Rows.Cast(Of DataRow)().Select(Function(r) r("database") & "." & r("procedure")).ToList()
                 Assert.Contains("eFAACT.ef_user_mobileandemail_get", calls)
                 Assert.Equal("eFAACTSupport.ef_customeraccess_validate", calls.Last())
+                Assert.Empty(dialogs.Shown)
             End Using
         End Using
     End Sub
@@ -47,7 +48,7 @@ Public Class LoginTests
         Dim data As New DataSet("zalvilixdata")
         DataStandIn.Table(data, "ef_user_mobileandemail_get", "eUserID", GetType(String), "ePassword", GetType(String), "EmployeeListID", GetType(String),
             "emailAddr", GetType(String), "ef_companyname", GetType(String), "use2fa_nav", GetType(String)).Rows.Add("demo", "demo", "80000001-1111", "demo@example.com", "Sample Engineering Co.", "0")
-        Using standIn As New DataStandIn(data)
+        Using standIn As New DataStandIn(data), dialogs As New Dialogs()
             SaveSetting("zalvilix", "efaact", "Key1", "")
             SaveSetting("zalvilix", "efaact", "Key3", "")
             Using login As New frmLogin
@@ -66,6 +67,7 @@ Public Class LoginTests
                 Dim calls = standIn.Calls().Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("procedure"))).ToList()
                 Assert.Equal(2, calls.Where(Function(c) c = "ef_user_mobileandemail_get").Count())
                 Assert.DoesNotContain("ef_customeraccess_validate", calls)
+                Assert.Empty(dialogs.Shown)
             End Using
         End Using
     End Sub
