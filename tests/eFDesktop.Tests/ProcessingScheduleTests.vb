@@ -42,9 +42,7 @@ Public Class ProcessingScheduleTests
 
     <Fact>
     Public Sub Step1SyncsTheListsAndImportsThePeriodFromQuickBooks()
-        Dim data = Sample()
-        DataStandIn.Table(data, "ef_accountdetail_get", "AccountName", GetType(String), "AccountListID", GetType(String), "CalcType", GetType(String), "CostCenterID", GetType(Integer)).Rows.Add("Service Revenue", QBTestCompany.Lid(8), "REV", 1)
-        Using qb As New QBTestCompany(), service As New DataStandIn(data)
+        Using qb As New QBTestCompany(), service As New DataStandIn(SampleWithRevenueAccount())
             Dim form = Open("frmProcessingSchedule")
             Check(form, 1)
             Part(form, "btn1_QBTxns").PerformClick()
@@ -92,9 +90,7 @@ Public Class ProcessingScheduleTests
 
     <Fact>
     Public Sub FullYearGLResyncImportsEveryProcessedPeriodGLOnly()
-        Dim data = Sample()
-        DataStandIn.Table(data, "ef_accountdetail_get", "AccountName", GetType(String), "AccountListID", GetType(String), "CalcType", GetType(String), "CostCenterID", GetType(Integer)).Rows.Add("Service Revenue", QBTestCompany.Lid(8), "REV", 1)
-        Using qb As New QBTestCompany(), service As New DataStandIn(data)
+        Using qb As New QBTestCompany(), service As New DataStandIn(SampleWithRevenueAccount())
             Dim form = Open("frmProcessingSchedule")
             UserClick(Part(form, "chkSyncIndirectsFullFY"))
             Part(form, "btn4_ReSyncFY").PerformClick()
@@ -174,6 +170,13 @@ Public Class ProcessingScheduleTests
             Done()
         End Using
     End Sub
+
+    ''' <summary>The sample data with the QuickBooks company's revenue account among the account details the period import reads.</summary>
+    Private Shared Function SampleWithRevenueAccount() As DataSet
+        Dim data = Sample()
+        DataStandIn.Table(data, "ef_accountdetail_get", "AccountName", GetType(String), "AccountListID", GetType(String), "CalcType", GetType(String), "CostCenterID", GetType(Integer)).Rows.Add("Service Revenue", QBTestCompany.Lid(8), "REV", 1)
+        Return data
+    End Function
 
     ''' <summary>The data stand-in's sample data.</summary>
     Friend Shared Function Sample() As DataSet
