@@ -13,13 +13,15 @@ Public Class clsMoveReceipts
     Public Exception As Exception
     Public ReceiptFolder As String = Nothing
     Public eFZipFolder As String = Nothing
+    Public ReceiptCount As Integer
 
     ''' <summary>
     ''' Each receipt row names its file by address (Receipt); it is saved as eF[ExpenseGroupID]_[file
-    ''' name] in ReceiptFolder and added to one zip per date range in eFZipFolder.
+    ''' name] in ReceiptFolder and added to one zip per date range in eFZipFolder; ReceiptCount counts them.
     ''' </summary>
     Public Sub StartDownload(ByVal StartDate As Date, ByVal EndDate As Date)
         Exception = Nothing
+        ReceiptCount = 0
         Try
             ReceiptFolder = GetReceiptFolder()
             eFZipFolder = FnBackslashAdd(ReceiptFolder) & "eFZip"
@@ -39,6 +41,7 @@ Public Class clsMoveReceipts
                     Dim ReceiptFile As String = Path.Combine(ReceiptFolder, ReceiptName)
                     Web.DownloadFile(Receipt, ReceiptFile)
                     Zip.CreateEntryFromFile(ReceiptFile, ReceiptName)
+                    ReceiptCount += 1
                 End While
             End Using
             dr.Close()

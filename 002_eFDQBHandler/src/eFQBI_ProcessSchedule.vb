@@ -465,8 +465,7 @@ Public Class eFQBI_ProcessSchedule
                                     ' handler below with Exception set.
                                     reportAmt = oColData.value.GetValue()
                                     GetAccountInfo(reportDescription)
-                                    ' AccountListID is Nothing only while no account lookup on
-                                    ' this instance has returned a row.
+                                    ' AccountListID is Nothing when the lookup returned no row.
                                     If IsNothing(AccountListID) Then
                                         Exception = New Exception("UNCHECK QuickBooks preference to 'Show lowest subaccount only'. If new account has been added run a Sync Lists.")
                                         Throw Exception
@@ -542,8 +541,8 @@ Public Class eFQBI_ProcessSchedule
             .Add(New parm("AccountName", SqlDbType.NVarChar, AccountName))
         End With
         Dim accountdr As IDataReader = eFAACT.GetData(DBName, "ef_accountdetail_get", accountparms)
-        ' Fields are assigned only for rows returned. With several rows the last one wins, and
-        ' with none the values from the previous lookup stay in place.
+        ' With several rows the last one wins; with none AccountListID stays Nothing.
+        AccountListID = Nothing
         While accountdr.Read
             AccountListID = accountdr.GetValue(accountdr.GetOrdinal("AccountListID"))
             CalcType = accountdr.GetValue(accountdr.GetOrdinal("CalcType"))

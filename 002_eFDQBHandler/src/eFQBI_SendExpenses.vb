@@ -108,6 +108,7 @@ Public Class eFQBI_SendExpenses
             Dim ExpAmount As Decimal = 0
             Dim eTax As Decimal = 0
             TotalForOffset = 0
+            PrevExpRptNbr = 0
             ActionCancelled = Nothing
 
             Dim responseMsg As IMsgSetResponse

@@ -10,13 +10,14 @@ Public Class frmMain
 
     Private Sub btnSyncLists_Click(sender As Object, e As EventArgs) Handles btnSyncLists.Click
         Me.Cursor = Cursors.WaitCursor
+        ' The menu is hidden, not closed, because closing it fires FormClosed and closes frmLogin.
+        ' It is hidden first, as frmLists shows it again when it closes itself in Load.
+        Me.Hide()
         With frmLists
             .FormHeader.Text = "eFAACT Sync Lists [" & frmLogin.ef_companyname & "]"
 
             .Show()
         End With
-        ' The menu is hidden, not closed, because closing it fires FormClosed and closes frmLogin.
-        Me.Hide()
         Me.Cursor = Cursors.Default
     End Sub
 

@@ -418,6 +418,11 @@ Partial Public Class frmProcessingSchedule
         Try
             Dim IRZIP As String = Nothing
             Dim ReceiptList As String = Nothing
+            Dim QBReceiptMgr As New eFD_QBHandler.clsMoveReceipts
+            QBReceiptMgr.StartDownload(InvoiceStart, InvoiceEnd)
+            If QBReceiptMgr.Exception IsNot Nothing Then Throw QBReceiptMgr.Exception
+            zipcnt += QBReceiptMgr.ReceiptCount
+            MyFolder = QBReceiptMgr.eFZipFolder
 
         Catch ex As Exception
             Exception = ex

@@ -137,16 +137,21 @@ Public Class ListsTests
         End Using
     End Sub
 
-    ''' <summary>A user without the Sync Lists process is turned back to the menu.</summary>
+    ''' <summary>A user without the Sync Lists process who presses Sync Lists on the menu is turned back to the menu.</summary>
     <Fact>
     Public Sub AnUnauthorizedUserIsSentBackToTheMenu()
         Dim data = ProcessingScheduleTests.Sample()
         data.Tables("efsGetAuthorizedProcesses").Rows.Clear()
-        Using service As New DataStandIn(data)
-            Dim lists = ShowLists()
+        Using service As New DataStandIn(data), dialogs As New Dialogs()
+            ProcessingScheduleTests.Program("frmLogin").EmployeeListID = "80000001-1111"
+            Dim menu As Form = ProcessingScheduleTests.Program("frmMain")
+            menu.Show()
+            Application.DoEvents()
+            Field(menu, "btnSyncLists").PerformClick()
+            Application.DoEvents()
 
-            Assert.True(lists.IsDisposed)
-            Dim menu = Application.OpenForms.OfType(Of frmMain)().Single()
+            Assert.True(menu.Visible)
+            Assert.DoesNotContain(Application.OpenForms.Cast(Of Form)(), Function(f) f.Visible AndAlso TypeOf f Is frmLists)
             Assert.Equal("Not authorized, see your eFAACT Administrator.", CStr(Field(menu, "txtheadermsg").Text))
         End Using
     End Sub

@@ -42,7 +42,7 @@ Public Class ProcessingScheduleTests
 
     <Fact>
     Public Sub Step1SyncsTheListsAndImportsThePeriodFromQuickBooks()
-        Using qb As New QBTestCompany(), service As New DataStandIn(SampleWithRevenueAccount())
+        Using qb As New QBTestCompany(), service As New DataStandIn(SampleWithAccounts())
             Dim form = Open("frmProcessingSchedule")
             Check(form, 1)
             Part(form, "btn1_QBTxns").PerformClick()
@@ -54,6 +54,23 @@ Public Class ProcessingScheduleTests
             Assert.Equal(CStr(#11/16/2026#) & " " & CStr(#11/30/2026#), QBTestCompany.CallsTo(service, "ef_session_ins").Select(Function(p) p("SessionStart") & " " & p("SessionEnd")).Single())
             Assert.Contains(QBTestCompany.CallsTo(service, "ef_qbi_process_00qbtxnresponse"), Function(p) p("QBElement") = "VendorCreditQuery" And p("QBXMLResponse").Contains(QBTestCompany.Tid(&H6D)))
             Assert.Empty(QBTestCompany.CallsTo(service, "efs_ProcessPeriodCancel"))
+            Done()
+        End Using
+    End Sub
+
+    ''' <summary>A profit and loss account that eFAACT does not hold stops the import; it is not filed under the account before it.</summary>
+    <Fact>
+    Public Sub Step1StopsAtAnAccountNotInEFAACT()
+        Dim data = SampleWithAccounts()
+        data.Tables("ef_accountdetail_get").Rows.RemoveAt(1)
+        Using qb As New QBTestCompany(), service As New DataStandIn(data)
+            Dim form = Open("frmProcessingSchedule")
+            Check(form, 1)
+            Part(form, "btn1_QBTxns").PerformClick()
+            Application.DoEvents()
+
+            Assert.Equal({QBTestCompany.Lid(8) & " 20000.00"}, QBTestCompany.CallsTo(service, "ef_qbi_accountsummary_ins").Select(Function(p) p("AccountListID") & " " & CDec(p("ActualAmount")).ToString("0.00")))
+            Assert.Equal("UNCHECK QuickBooks preference to 'Show lowest subaccount only'. If new account has been added run a Sync Lists.", Part(form, "lblStatus").Text)
             Done()
         End Using
     End Sub
@@ -90,7 +107,7 @@ Public Class ProcessingScheduleTests
 
     <Fact>
     Public Sub FullYearGLResyncImportsEveryProcessedPeriodGLOnly()
-        Using qb As New QBTestCompany(), service As New DataStandIn(SampleWithRevenueAccount())
+        Using qb As New QBTestCompany(), service As New DataStandIn(SampleWithAccounts())
             Dim form = Open("frmProcessingSchedule")
             UserClick(Part(form, "chkSyncIndirectsFullFY"))
             Part(form, "btn4_ReSyncFY").PerformClick()
@@ -103,6 +120,30 @@ Public Class ProcessingScheduleTests
             Assert.False(Part(form, "chkSyncIndirectsFullFY").Checked)
             Done()
         End Using
+    End Sub
+
+    ''' <summary>Zip Receipts zips the receipts of each ticked processed period and says how many and where.</summary>
+    <Fact>
+    Public Sub ZipReceiptsZipsTheReceiptsOfTheTickedProcessedPeriods()
+        Dim folder = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Dim receipt = Path.Combine(Directory.CreateDirectory(folder).FullName, "hotel.jpg")
+        File.WriteAllText(receipt, "hotel receipt")
+        Dim data = Sample()
+        data.Tables("efsGettblSystem").Select("Type = 'ShowReceiptButton'")(0)("Value") = "1"
+        data.Tables("efsGettblSystem").Select("Type = 'ReceiptDownloadFolder'")(0)("Value") = folder
+        DataStandIn.Table(data, "ef_expensereceipt_get", "ExpenseGroupID", GetType(Integer), "Receipt", GetType(String)).Rows.Add(101, New Uri(receipt).AbsoluteUri)
+        Using service As New DataStandIn(data)
+            Dim form = Open("frmProcessingSchedule")
+            Check(form, 2)
+            Assert.True(Part(form, "btnZipInvoiceReceipts").Visible)
+            Part(form, "btnZipInvoiceReceipts").PerformClick()
+
+            Assert.Equal("1 receipt(s) zipped. " & folder & "\eFZip", Part(form, "lblStatus").Text)
+            Assert.Equal({CStr(#11/1/2026#) & " " & CStr(#11/15/2026#)}, QBTestCompany.CallsTo(service, "ef_expensereceipt_get").Select(Function(p) p("StartDate") & " " & p("EndDate")))
+            Assert.True(File.Exists(Path.Combine(folder, "eFZip", "eFReceipts_20261101_20261115.zip")))
+            Done()
+        End Using
+        Directory.Delete(folder, True)
     End Sub
 
     <Fact>
@@ -171,10 +212,13 @@ Public Class ProcessingScheduleTests
         End Using
     End Sub
 
-    ''' <summary>The sample data with the QuickBooks company's revenue account among the account details the period import reads.</summary>
-    Private Shared Function SampleWithRevenueAccount() As DataSet
+    ''' <summary>The sample data with the QuickBooks company's profit and loss accounts (revenue, rent) among the account details the period import reads.</summary>
+    Private Shared Function SampleWithAccounts() As DataSet
         Dim data = Sample()
-        DataStandIn.Table(data, "ef_accountdetail_get", "AccountName", GetType(String), "AccountListID", GetType(String), "CalcType", GetType(String), "CostCenterID", GetType(Integer)).Rows.Add("Service Revenue", QBTestCompany.Lid(8), "REV", 1)
+        With DataStandIn.Table(data, "ef_accountdetail_get", "AccountName", GetType(String), "AccountListID", GetType(String), "CalcType", GetType(String), "CostCenterID", GetType(Integer)).Rows
+            .Add("Service Revenue", QBTestCompany.Lid(8), "REV", 1)
+            .Add("Rent", QBTestCompany.Lid(11), "GAE", 1)
+        End With
         Return data
     End Function
 

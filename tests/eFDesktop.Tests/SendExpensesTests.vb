@@ -75,7 +75,8 @@ Public Class SendExpensesTests
 
     ''' <summary>
     ''' Resend lists everyone with expenses in the range; after the warning is accepted (and not
-    ''' when it is cancelled) each ticked person's reports are reset for the range and sent again.
+    ''' when it is cancelled) each ticked person's reports are reset for the range and sent again,
+    ''' also a second time on the same screen.
     ''' </summary>
     <Fact>
     Public Sub ResendResetsAndSendsAgainOnceConfirmed()
@@ -84,7 +85,7 @@ Public Class SendExpensesTests
             .Add(Lid(40), "Dana Ortiz")
             .Add(Lid(41), "Lee Chen")
         End With
-        Using qb As New QBTestCompany(), service As New DataStandIn(data), dialogs As New Dialogs("Cancel", "OK"), form = ShowScreen("frmSendExpenses")
+        Using qb As New QBTestCompany(), service As New DataStandIn(data), dialogs As New Dialogs("Cancel", "OK", "OK"), form = ShowScreen("frmSendExpenses")
             PickNovember(form)
             Dim reset = Ctl(Of CheckBox)(form, "ChkReset")
             Assert.True(reset.Visible)
@@ -98,13 +99,17 @@ Public Class SendExpensesTests
             Assert.Equal("Reset process cancelled.", Ctl(Of ToolStripLabel)(form, "lblStatus").Text)
             Assert.Empty(CallsTo(service, "ef_expensereport_reset"))
             Press(form, "btnResetExpenses")
+            tree.Nodes(Lid(40)).Checked = True
+            Press(form, "btnResetExpenses")
 
-            Assert.Equal(2, dialogs.Shown.Count)
+            Assert.Equal(3, dialogs.Shown.Count)
             Assert.All(dialogs.Shown, Sub(m) Assert.StartsWith("ORIGINAL EXPENSE REPORT MUST BE DELETED IN QUICKBOOKS", m))
             Assert.Equal("Expense reports reset. IMPORTANT delete expense report in QuickBooks before re-sending.", Ctl(Of ToolStripLabel)(form, "lblStatus").Text)
-            Assert.Equal({CStr(#11/1/2026#), CStr(#11/30/2026#), Lid(40)}, CallsTo(service, "ef_expensereport_reset").Single().Values)
-            Assert.Equal({Lid(40), "Yes", CStr(#11/1/2026#), CStr(#11/30/2026#)}, CallsTo(service, "ef_qbi_sendexpenses_get").Single().Values)
-            Assert.Equal(Bill(qb).Element("TxnID").Value, CallsTo(service, "efs_UPDUserBillTXNID").Single()("TxnId"))
+            Assert.All(CallsTo(service, "ef_expensereport_reset"), Sub(p) Assert.Equal({CStr(#11/1/2026#), CStr(#11/30/2026#), Lid(40)}, p.Values))
+            Assert.All(CallsTo(service, "ef_qbi_sendexpenses_get"), Sub(p) Assert.Equal({Lid(40), "Yes", CStr(#11/1/2026#), CStr(#11/30/2026#)}, p.Values))
+            Dim bills = qb.Entries("Bill").Where(Function(e) e.Element("RefNumber")?.Value = "101").Select(Function(e) e.Element("TxnID").Value)
+            Assert.Equal(2, bills.Count())
+            Assert.Equal(bills, CallsTo(service, "efs_UPDUserBillTXNID").Select(Function(p) p("TxnId")))
         End Using
     End Sub
 
