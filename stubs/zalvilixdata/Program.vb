@@ -4,7 +4,8 @@
 ' - a request on the vendor's support database (eFAACTSupport, or SQLInstance Support) is the vendor's
 '   account and licensing server, which is not rebuilt: it gets no rows, so the licence check refuses;
 ' - otherwise a table named after the procedure gives its rows whose columns equal each parameter
-'   that has a column of the same name (empty or "null" values filter nothing); no table, no rows;
+'   that has a column of the same name; an empty value filters like any other, and only "null" (which
+'   006's data class sends as SQL NULL, the procedures' "any") filters nothing; no table, no rows;
 ' - every call is logged on the console and as a row of the file's `calls` table, saved at once.
 ' Usage: zalvilixdata.exe <data.xml> [port]   (port defaults to the config's appSettings "port")
 Imports System.Configuration
@@ -74,7 +75,7 @@ Public Class DataService
 
     Private Shared Function Matches(row As DataRow, p As zalvilix.sql.Parm) As Boolean
         Dim name As String = p.Name.TrimStart("@"c)
-        If Not row.Table.Columns.Contains(name) OrElse String.IsNullOrEmpty(p.Value) OrElse p.Value.ToLower = "null" Then Return True
+        If Not row.Table.Columns.Contains(name) OrElse String.Equals(p.Value, "null", StringComparison.OrdinalIgnoreCase) Then Return True
         If row.IsNull(name) Then Return False
         Dim column As DataColumn = row.Table.Columns(name)
         Try

@@ -39,9 +39,9 @@ Public Class LoginTests
     End Sub
 
     ''' <summary>
-    ''' A wrong password, or an empty user name, gets the bad-credentials message before any
-    ''' licence check: the password is cleared, the user name and PIN stay. (The data stand-in
-    ''' filters nothing on an empty value, so an empty field beside a right one finds that user.)
+    ''' A wrong password, or an empty user name beside a right password, gets the bad-credentials
+    ''' message and nothing is asked after the user lookup: the password is cleared, the user name
+    ''' and PIN stay.
     ''' </summary>
     <Fact>
     Public Sub BadPasswordAndEmptyUserNameAreRefused()
@@ -53,7 +53,7 @@ Public Class LoginTests
             SaveSetting("zalvilix", "efaact", "Key3", "")
             Using login As New frmLogin
                 login.Show()
-                For Each typed In {({"demo", "wrong"}), ({"", "wrong"})}
+                For Each typed In {({"demo", "wrong"}), ({"", "demo"})}
                     login.Controls("username").Text = typed(0)
                     login.Controls("userpswd").Text = typed(1)
                     login.Controls("userPIN").Text = "1234"
@@ -66,7 +66,7 @@ Public Class LoginTests
                 Next
                 Dim calls = standIn.Calls().Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("procedure"))).ToList()
                 Assert.Equal(2, calls.Where(Function(c) c = "ef_user_mobileandemail_get").Count())
-                Assert.DoesNotContain("ef_customeraccess_validate", calls)
+                Assert.Equal("ef_user_mobileandemail_get", calls.Last())
                 Assert.Empty(dialogs.Shown)
             End Using
         End Using
