@@ -13,9 +13,8 @@ Public Class ListsTests
 
     ''' <summary>The lists screen (the program's default instance) shown for the sample user, as the menu opens it.</summary>
     Private Shared Function ShowLists() As Form
-        Dim forms As Object = GetType(frmMain).Assembly.GetType("eFDesktop.My.MyProject").GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
-        forms.frmLogin.EmployeeListID = "80000001-1111"
-        Dim lists As Form = forms.frmLists
+        ProcessingScheduleTests.Program("frmLogin").EmployeeListID = "80000001-1111"
+        Dim lists As Form = ProcessingScheduleTests.Program("frmLists")
         lists.Show()
         Application.DoEvents()
         Return lists

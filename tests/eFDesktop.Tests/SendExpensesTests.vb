@@ -46,8 +46,13 @@ Public Class SendExpensesTests
         Application.DoEvents()
     End Sub
 
+    ''' <summary>The bills made from expense report 101.</summary>
+    Private Shared Function Bills(qb As QBTestCompany) As IEnumerable(Of XElement)
+        Return qb.Entries("Bill").Where(Function(e) e.Element("RefNumber")?.Value = "101")
+    End Function
+
     Private Shared Function Bill(qb As QBTestCompany) As XElement
-        Return qb.Entries("Bill").Single(Function(e) e.Element("RefNumber")?.Value = "101")
+        Return Bills(qb).Single()
     End Function
 
     ''' <summary>
@@ -105,11 +110,13 @@ Public Class SendExpensesTests
             Assert.Equal(3, dialogs.Shown.Count)
             Assert.All(dialogs.Shown, Sub(m) Assert.StartsWith("ORIGINAL EXPENSE REPORT MUST BE DELETED IN QUICKBOOKS", m))
             Assert.Equal("Expense reports reset. IMPORTANT delete expense report in QuickBooks before re-sending.", Ctl(Of ToolStripLabel)(form, "lblStatus").Text)
-            Assert.All(CallsTo(service, "ef_expensereport_reset"), Sub(p) Assert.Equal({CStr(#11/1/2026#), CStr(#11/30/2026#), Lid(40)}, p.Values))
-            Assert.All(CallsTo(service, "ef_qbi_sendexpenses_get"), Sub(p) Assert.Equal({Lid(40), "Yes", CStr(#11/1/2026#), CStr(#11/30/2026#)}, p.Values))
-            Dim bills = qb.Entries("Bill").Where(Function(e) e.Element("RefNumber")?.Value = "101").Select(Function(e) e.Element("TxnID").Value)
-            Assert.Equal(2, bills.Count())
-            Assert.Equal(bills, CallsTo(service, "efs_UPDUserBillTXNID").Select(Function(p) p("TxnId")))
+            Dim resetFor = {CStr(#11/1/2026#), CStr(#11/30/2026#), Lid(40)}
+            Assert.Equal({resetFor, resetFor}, CallsTo(service, "ef_expensereport_reset").Select(Function(p) p.Values.ToArray()))
+            Dim sent = {Lid(40), "Yes", CStr(#11/1/2026#), CStr(#11/30/2026#)}
+            Assert.Equal({sent, sent}, CallsTo(service, "ef_qbi_sendexpenses_get").Select(Function(p) p.Values.ToArray()))
+            Dim made = Bills(qb).Select(Function(e) e.Element("TxnID").Value).ToList()
+            Assert.Equal(2, made.Count)
+            Assert.Equal(made, CallsTo(service, "efs_UPDUserBillTXNID").Select(Function(p) p("TxnId")))
         End Using
     End Sub
 
