@@ -98,6 +98,7 @@ Public Class frmLists
         ' Closing from Load still raises Closing, so frmMain is shown again.
         If Not frmLogin.ValidateProcess(processid) Then
             frmMain.txtheadermsg.Text = "Not authorized, see your eFAACT Administrator."
+            frmMain.txtheadermsg.ForeColor = Color.Blue
             Me.Close()
         End If
 

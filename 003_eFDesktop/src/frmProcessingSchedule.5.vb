@@ -127,6 +127,7 @@ Partial Public Class frmProcessingSchedule
     End Sub
 
     Private Sub btnZipInvoiceReceipts_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnZipInvoiceReceipts.Click
+        zipcnt = 0
         For Each row As DataGridViewRow In grdProcessingSchedule.Rows
             ' Only checked periods whose status begins with Processed are zipped. Option Compare
             ' Text makes this match case-insensitive.
@@ -138,6 +139,7 @@ Partial Public Class frmProcessingSchedule
         ' The count message is skipped when the status label already reports a cancellation.
         If lblStatus.Text Like "*cancelled*" = False Then
             lblStatus.Text = zipcnt & " receipt(s) zipped. " & MyFolder
+            lblStatus.Visible = True
         End If
 
     End Sub

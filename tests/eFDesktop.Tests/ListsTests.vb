@@ -152,6 +152,7 @@ Public Class ListsTests
             Assert.True(menu.Visible)
             Assert.DoesNotContain(Application.OpenForms.Cast(Of Form)(), Function(f) f.Visible AndAlso TypeOf f Is frmLists)
             Assert.Equal("Not authorized, see your eFAACT Administrator.", CStr(Field(menu, "txtheadermsg").Text))
+            Assert.Equal(Drawing.Color.Blue, CType(Field(menu, "txtheadermsg"), Control).ForeColor)
         End Using
     End Sub
 

@@ -139,8 +139,11 @@ Public Class ProcessingScheduleTests
             Part(form, "btnZipInvoiceReceipts").PerformClick()
 
             Assert.Equal("1 receipt(s) zipped. " & folder & "\eFZip", Part(form, "lblStatus").Text)
+            Assert.True(Part(form, "lblStatus").Visible)
             Assert.Equal({CStr(#11/1/2026#) & " " & CStr(#11/15/2026#)}, QBTestCompany.CallsTo(service, "ef_expensereceipt_get").Select(Function(p) p("StartDate") & " " & p("EndDate")))
             Assert.True(File.Exists(Path.Combine(folder, "eFZip", "eFReceipts_20261101_20261115.zip")))
+            Part(form, "btnZipInvoiceReceipts").PerformClick()
+            Assert.Equal("1 receipt(s) zipped. " & folder & "\eFZip", Part(form, "lblStatus").Text)
             Done()
         End Using
         Directory.Delete(folder, True)
