@@ -151,8 +151,9 @@ Public Class ListsTests
 
             Assert.True(menu.Visible)
             Assert.DoesNotContain(Application.OpenForms.Cast(Of Form)(), Function(f) f.Visible AndAlso TypeOf f Is frmLists)
-            Assert.Equal("Not authorized, see your eFAACT Administrator.", CStr(Field(menu, "txtheadermsg").Text))
-            Assert.Equal(Drawing.Color.Blue, CType(Field(menu, "txtheadermsg"), Control).ForeColor)
+            Dim header As Control = Field(menu, "txtheadermsg")
+            Assert.Equal("Not authorized, see your eFAACT Administrator.", header.Text)
+            Assert.Equal(Drawing.Color.Blue, header.ForeColor)
         End Using
     End Sub
 

@@ -138,12 +138,13 @@ Public Class ProcessingScheduleTests
             Assert.True(Part(form, "btnZipInvoiceReceipts").Visible)
             Part(form, "btnZipInvoiceReceipts").PerformClick()
 
-            Assert.Equal("1 receipt(s) zipped. " & folder & "\eFZip", Part(form, "lblStatus").Text)
+            Dim zipped = "1 receipt(s) zipped. " & folder & "\eFZip"
+            Assert.Equal(zipped, Part(form, "lblStatus").Text)
             Assert.True(Part(form, "lblStatus").Visible)
             Assert.Equal({CStr(#11/1/2026#) & " " & CStr(#11/15/2026#)}, QBTestCompany.CallsTo(service, "ef_expensereceipt_get").Select(Function(p) p("StartDate") & " " & p("EndDate")))
             Assert.True(File.Exists(Path.Combine(folder, "eFZip", "eFReceipts_20261101_20261115.zip")))
             Part(form, "btnZipInvoiceReceipts").PerformClick()
-            Assert.Equal("1 receipt(s) zipped. " & folder & "\eFZip", Part(form, "lblStatus").Text)
+            Assert.Equal(zipped, Part(form, "lblStatus").Text)
             Done()
         End Using
         Directory.Delete(folder, True)
