@@ -123,7 +123,7 @@ namespace zalvilix.sql
 			Exception = null;
 			try
 			{
-				string connectionString = "Data Source=[DataSource];Initial Catalog=[DatabaseName];User ID=[UserName];Password=[Password];Encrypt=True;TrustServerCertificate=True;Connect Timeout=60;Pooling=True;MultipleActiveResultSets=True;Max Pool Size=500;";
+				string connectionString = "Data Source=[DataSource];Initial Catalog=[DatabaseName];User ID=[UserName];Password=[Password];Encrypt=True;TrustServerCertificate=False;Connect Timeout=60;Pooling=True;MultipleActiveResultSets=True;Max Pool Size=500;";
 				zalvilix.security.clsEncryptedQueryString connectionStringProperties = new zalvilix.security.clsEncryptedQueryString("ENCRYPTED_SUPPORT_CREDENTIALS_PLACEHOLDER");
 				// Placeholders are filled one at a time with Replace, so a value containing
 				// another placeholder's bracketed name would be replaced again by a later step.
