@@ -30,16 +30,15 @@ namespace zalvilix.sql
 			Exception = null;
 			try
 			{
-				SqlConnection sqlConnection1 = sqlConnection;
 				// Matching is case-insensitive through the lowercase copy. A name other than
 				// efaact, efaactimage or efaactsystem leaves the connection string empty, so Open
 				// fails and the failure is reported through Exception.
-				string str = DatabaseName.ToLower();
-				if (Operators.CompareString(str, "efaact", false) != 0)
+				string lowerDatabaseName = DatabaseName.ToLower();
+				if (Operators.CompareString(lowerDatabaseName, "efaact", false) != 0)
 				{
-					if (Operators.CompareString(str, "efaactimage", false) != 0)
+					if (Operators.CompareString(lowerDatabaseName, "efaactimage", false) != 0)
 					{
-						if (Operators.CompareString(str, "efaactsystem", false) == 0)
+						if (Operators.CompareString(lowerDatabaseName, "efaactsystem", false) == 0)
 						{
 							eFAACT_ConnectionString = sQLCredentials.eFAACTSystem_ConnectionString;
 						}
@@ -53,14 +52,12 @@ namespace zalvilix.sql
 				{
 					eFAACT_ConnectionString = sQLCredentials.eFAACT_ConnectionString;
 				}
-				sqlConnection1.ConnectionString = eFAACT_ConnectionString;
-				sqlConnection1.Open();
-				sqlConnection1 = null;
+				sqlConnection.ConnectionString = eFAACT_ConnectionString;
+				sqlConnection.Open();
 			}
-			catch (Exception exception1)
+			catch (Exception exception)
 			{
-				ProjectData.SetProjectError(exception1);
-				Exception exception = exception1;
+				ProjectData.SetProjectError(exception);
 				// The message names the customer and database so callers can tell which lookup
 				// failed.
 				Exception = new Exception(string.Concat(new string[] { "zalvilix.sql.connection.getsqlclientconnection(", CustomerId.ToString(), ", ", DatabaseName, ") - ", exception.ToString() }));
@@ -80,13 +77,12 @@ namespace zalvilix.sql
 			Exception = null;
 			try
 			{
-				SqlConnection sqlConnection1 = sqlConnection;
-				string str = DatabaseName.ToLower();
-				if (Operators.CompareString(str, "efaact", false) != 0)
+				string lowerDatabaseName = DatabaseName.ToLower();
+				if (Operators.CompareString(lowerDatabaseName, "efaact", false) != 0)
 				{
-					if (Operators.CompareString(str, "efaactimage", false) != 0)
+					if (Operators.CompareString(lowerDatabaseName, "efaactimage", false) != 0)
 					{
-						if (Operators.CompareString(str, "efaactsystem", false) == 0)
+						if (Operators.CompareString(lowerDatabaseName, "efaactsystem", false) == 0)
 						{
 							eFAACT_ConnectionString = SQLCredentials.eFAACTSystem_ConnectionString;
 						}
@@ -100,14 +96,12 @@ namespace zalvilix.sql
 				{
 					eFAACT_ConnectionString = SQLCredentials.eFAACT_ConnectionString;
 				}
-				sqlConnection1.ConnectionString = eFAACT_ConnectionString;
-				sqlConnection1.Open();
-				sqlConnection1 = null;
+				sqlConnection.ConnectionString = eFAACT_ConnectionString;
+				sqlConnection.Open();
 			}
-			catch (Exception exception1)
+			catch (Exception exception)
 			{
-				ProjectData.SetProjectError(exception1);
-				Exception exception = exception1;
+				ProjectData.SetProjectError(exception);
 				Exception = new Exception(string.Concat("zalvilix.sql.connection.getsqlclientconnection(SQLCredentials, ", DatabaseName, ") - ", exception.ToString()));
 				ProjectData.ClearProjectError();
 			}
@@ -134,10 +128,9 @@ namespace zalvilix.sql
 				sqlConnection.ConnectionString = connectionString;
 				sqlConnection.Open();
 			}
-			catch (Exception exception1)
+			catch (Exception exception)
 			{
-				ProjectData.SetProjectError(exception1);
-				Exception exception = exception1;
+				ProjectData.SetProjectError(exception);
 				Exception = new Exception(string.Concat("zalvilix.sql.connection.getsqlclientconnectiontosupport - ", exception.ToString()));
 				ProjectData.ClearProjectError();
 			}
@@ -171,10 +164,9 @@ namespace zalvilix.sql
 				XmlReaderSettings xmlReaderSettings = new XmlReaderSettings() { DtdProcessing = DtdProcessing.Prohibit, XmlResolver = null };
 				dataTable.ReadXml(XmlReader.Create(streamReader, xmlReaderSettings));
 			}
-			catch (Exception exception1)
+			catch (Exception exception)
 			{
-				ProjectData.SetProjectError(exception1);
-				Exception exception = exception1;
+				ProjectData.SetProjectError(exception);
 				Exception = new Exception("zalvilix.sql.connection.loadconnectionstrings - " + exception.ToString());
 				ProjectData.ClearProjectError();
 			}
@@ -187,10 +179,9 @@ namespace zalvilix.sql
 					streamReader.Close();
 				}
 			}
-			catch (Exception exception3)
+			catch (Exception exception)
 			{
-				ProjectData.SetProjectError(exception3);
-				Exception exception2 = exception3;
+				ProjectData.SetProjectError(exception);
 				ProjectData.ClearProjectError();
 			}
 			return dataTable;
@@ -204,43 +195,43 @@ namespace zalvilix.sql
 		/// </summary>
 		public static string GetConnectionStringFileLocation()
 		{
-			string str = string.Empty;
+			string folder = string.Empty;
 			Assembly executingAssembly = Assembly.GetExecutingAssembly();
 			UriBuilder path = new UriBuilder(executingAssembly.CodeBase);
 			// CodeBase is a URI, so spaces come back as %20 and have to be turned back into spaces
 			// to get a usable path.
-			str = System.IO.Path.GetDirectoryName(path.Path).Replace("%20", " ");
-			string[] strArrays = str.Split(new char[] { '\\' });
+			folder = System.IO.Path.GetDirectoryName(path.Path).Replace("%20", " ");
+			string[] folderNames = folder.Split(new char[] { '\\' });
 			// The last path segment is compared with "bin" case-sensitively.
-			if (Operators.CompareString(strArrays[Information.UBound(strArrays, 1)], "bin", false) != 0)
+			if (Operators.CompareString(folderNames[Information.UBound(folderNames, 1)], "bin", false) != 0)
 			{
-				DirectoryInfo directoryInfo = new DirectoryInfo(str);
-				bool flag = false;
+				DirectoryInfo directoryInfo = new DirectoryInfo(folder);
+				bool agentFound = false;
 				FileInfo[] files = directoryInfo.GetFiles("*.exe");
-				int num = 0;
-				while (num < files.Length)
+				int index = 0;
+				while (index < files.Length)
 				{
-					FileInfo fileInfo = files[num];
+					FileInfo fileInfo = files[index];
 					if (Operators.CompareString(fileInfo.Name.ToLower(), "efaacthostedagent.exe", false) != 0 && Operators.CompareString(fileInfo.Name.ToLower(), "efaactagent.exe", false) != 0)
 					{
-						num++;
+						index++;
 					}
 					else
 					{
-						flag = true;
+						agentFound = true;
 						break;
 					}
 				}
-				if (!flag)
+				if (!agentFound)
 				{
-					str = Environment.GetFolderPath(Environment.SpecialFolder.Personal);
+					folder = Environment.GetFolderPath(Environment.SpecialFolder.Personal);
 				}
 			}
-			else if (Operators.CompareString(Environment.UserDomainName.ToLower(), "apphosting", false) == 0 && LikeOperator.LikeString(My.MyProject.Computer.Name.ToLower(), "app-websvr*-a", CompareMethod.Binary) && str.Contains("reports") & str.Contains("bin"))
+			else if (Operators.CompareString(Environment.UserDomainName.ToLower(), "apphosting", false) == 0 && LikeOperator.LikeString(My.MyProject.Computer.Name.ToLower(), "app-websvr*-a", CompareMethod.Binary) && folder.Contains("reports") & folder.Contains("bin"))
 			{
-				str = "\\\\apphosting.example\\webresources\\content\\reports\\bin";
+				folder = "\\\\apphosting.example\\webresources\\content\\reports\\bin";
 			}
-			return str;
+			return folder;
 		}
 	}
 }
