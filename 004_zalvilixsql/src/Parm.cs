@@ -68,14 +68,14 @@ namespace zalvilix.sql
 
 		public override string ToString()
 		{
-			string str = "";
+			string text = "";
 			// Fields are written as key, char 254, value, and the fields are joined by char 255.
 			// Parms.FromString splits on these same characters, so a name or value that contains
 			// one of them will not read back correctly.
-			str = str + "name" + Conversions.ToString(Strings.Chr(254)) + this.proName;
-			str = str + Conversions.ToString(Strings.Chr(255)) + "datatype" + Conversions.ToString(Strings.Chr(254)) + this.proDataType.ToString();
-			str = str + Conversions.ToString(Strings.Chr(255)) + "value" + Conversions.ToString(Strings.Chr(254)) + this.proValue;
-			return str;
+			text = text + "name" + Conversions.ToString(Strings.Chr(254)) + this.proName;
+			text = text + Conversions.ToString(Strings.Chr(255)) + "datatype" + Conversions.ToString(Strings.Chr(254)) + this.proDataType.ToString();
+			text = text + Conversions.ToString(Strings.Chr(255)) + "value" + Conversions.ToString(Strings.Chr(254)) + this.proValue;
+			return text;
 		}
 	}
 }

@@ -29,31 +29,30 @@ namespace zalvilix.sql
 		/// </summary>
 		public override string ToString()
 		{
-			string str = string.Empty;
+			string text = string.Empty;
 			this.Exception = null;
 			try
 			{
 				int count = base.Count - 1;
 				for (int i = 0; i <= count; i++)
 				{
-					if (str.Length != 0)
+					if (text.Length != 0)
 					{
-						str = str + Conversions.ToString(Strings.Chr(253)) + base[i].ToString();
+						text = text + Conversions.ToString(Strings.Chr(253)) + base[i].ToString();
 					}
 					else
 					{
-						str = base[i].ToString();
+						text = base[i].ToString();
 					}
 				}
 			}
-			catch (Exception exception1)
+			catch (Exception exception)
 			{
-				ProjectData.SetProjectError(exception1);
-				Exception exception = exception1;
+				ProjectData.SetProjectError(exception);
 				this.Exception = exception;
 				ProjectData.ClearProjectError();
 			}
-			return str;
+			return text;
 		}
 
 		/// <summary>
@@ -67,48 +66,45 @@ namespace zalvilix.sql
 			this.Exception = null;
 			try
 			{
-				string[] strArrays = Text.Split(new char[] { (char)(Strings.Chr(253)) });
-				Parm instance = null;
-				int num = Information.UBound(strArrays, 1);
-				for (int i = 0; i <= num; i++)
+				string[] items = Text.Split(new char[] { Strings.Chr(253) });
+				Parm parm = null;
+				int lastItem = Information.UBound(items, 1);
+				for (int i = 0; i <= lastItem; i++)
 				{
-					string[] strArrays1 = strArrays[i].Split(new char[] { (char)(Strings.Chr(255)) });
-					instance = new Parm();
-					Parm parm = instance;
-					int num1 = Information.UBound(strArrays1, 1);
-					for (int j = 0; j <= num1; j++)
+					string[] fields = items[i].Split(new char[] { Strings.Chr(255) });
+					parm = new Parm();
+					int lastField = Information.UBound(fields, 1);
+					for (int j = 0; j <= lastField; j++)
 					{
-						string[] strArrays2 = strArrays1[j].Split(new char[] { (char)(Strings.Chr(254)) });
-						string str = strArrays2[0];
-						if (Operators.CompareString(str, "name", false) != 0)
+						string[] keyAndValue = fields[j].Split(new char[] { Strings.Chr(254) });
+						string key = keyAndValue[0];
+						if (Operators.CompareString(key, "name", false) != 0)
 						{
-							if (Operators.CompareString(str, "datatype", false) != 0)
+							if (Operators.CompareString(key, "datatype", false) != 0)
 							{
-								if (Operators.CompareString(str, "value", false) == 0)
+								if (Operators.CompareString(key, "value", false) == 0)
 								{
-									parm.Value = strArrays2[1];
+									parm.Value = keyAndValue[1];
 								}
 							}
 							else
 							{
 								// The data type is parsed by name and ignores case, matching the
 								// enum name written by Parm.ToString.
-								parm.DataType = (SqlDbType)Enum.Parse(typeof(SqlDbType), strArrays2[1], true);
+								parm.DataType = (SqlDbType)Enum.Parse(typeof(SqlDbType), keyAndValue[1], true);
 							}
 						}
 						else
 						{
-							parm.Name = strArrays2[1];
+							parm.Name = keyAndValue[1];
 						}
 					}
-					parm = null;
-					this.Add(instance);
+					this.Add(parm);
 				}
 			}
-			catch (Exception exception1)
+			catch (Exception exception)
 			{
-				ProjectData.SetProjectError(exception1);
-				Exception exception = exception1;
+				ProjectData.SetProjectError(exception);
 				this.Exception = exception;
 				ProjectData.ClearProjectError();
 			}
