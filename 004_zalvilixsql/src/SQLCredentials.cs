@@ -99,7 +99,7 @@ namespace zalvilix.sql
 			this.proeFAACT_CNString = string.Empty;
 			this.proeFAACTSystem_CNString = string.Empty;
 			this.proeFAACTImage_CNString = string.Empty;
-			string str = string.Empty;
+			string databaseName = string.Empty;
 			this.proCustomerID = CustomerID;
 			try
 			{
@@ -114,35 +114,34 @@ namespace zalvilix.sql
 						try
 						{
 							RegistryKey registryKey = null;
-							string str1 = string.Empty;
+							string instanceName = string.Empty;
 							registryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\\Microsoft\\Microsoft SQL Server\\Instance Names\\SQL", false);
 							string[] valueNames = registryKey.GetValueNames();
-							int num = 0;
-							while (num < valueNames.Length)
+							int index = 0;
+							while (index < valueNames.Length)
 							{
-								str1 = valueNames[num];
-								if ((!str1.ToUpper().StartsWith("EF_") ? false : Operators.CompareString(str1.ToUpper(), "EF_REPORTING", false) != 0))
+								instanceName = valueNames[index];
+								if ((!instanceName.ToUpper().StartsWith("EF_") ? false : Operators.CompareString(instanceName.ToUpper(), "EF_REPORTING", false) != 0))
 								{
-									string str2 = Conversions.ToString(registryKey.GetValue(str1, ""));
-									RegistryKey registryKey1 = null;
-									registryKey1 = Registry.LocalMachine.OpenSubKey(string.Concat("software\\microsoft\\microsoft sql server\\", str2, "\\mssqlserver"), false);
-									this.proCustomerID = Conversions.ToInteger(registryKey1.GetValue("customerid", "-1"));
+									string instanceId = Conversions.ToString(registryKey.GetValue(instanceName, ""));
+									RegistryKey instanceKey = null;
+									instanceKey = Registry.LocalMachine.OpenSubKey(string.Concat("software\\microsoft\\microsoft sql server\\", instanceId, "\\mssqlserver"), false);
+									this.proCustomerID = Conversions.ToInteger(instanceKey.GetValue("customerid", "-1"));
 									if (this.proCustomerID > -1)
 									{
 										break;
 									}
 								}
-								num++;
+								index++;
 							}
 							if (this.proCustomerID == -1)
 							{
 								this.proCustomerID = 286;
 							}
 						}
-						catch (Exception exception2)
+						catch (Exception exception)
 						{
-							ProjectData.SetProjectError(exception2);
-							Exception exception = exception2;
+							ProjectData.SetProjectError(exception);
 							this.proCustomerID = 286;
 							ProjectData.ClearProjectError();
 						}
@@ -165,7 +164,7 @@ namespace zalvilix.sql
 				this.proeFAACT_CNString = clsEncryptedQueryString["ConnectionString"];
 				// Only the main database's string is parsed for user name and password; the
 				// database name it finds is discarded.
-				this.GetConnectionStringProperties(this.eFAACT_ConnectionString, ref this.proUserName, ref this.proPassword, ref str);
+				this.GetConnectionStringProperties(this.eFAACT_ConnectionString, ref this.proUserName, ref this.proPassword, ref databaseName);
 				dataViews.RowFilter = string.Concat(new string[] { " CustomerId = '", Conversions.ToString(this.proCustomerID), "' AND DatabaseName = 'eFAACTImage'" });
 				clsEncryptedQueryString = new clsEncryptedQueryString(Conversions.ToString(dataViews[0]["ConnectionString"]));
 				this.proeFAACTImage_CNString = clsEncryptedQueryString["ConnectionString"];
@@ -173,11 +172,10 @@ namespace zalvilix.sql
 				clsEncryptedQueryString = new clsEncryptedQueryString(Conversions.ToString(dataViews[0]["ConnectionString"]));
 				this.proeFAACTSystem_CNString = clsEncryptedQueryString["ConnectionString"];
 			}
-			catch (Exception exception3)
+			catch (Exception exception)
 			{
-				ProjectData.SetProjectError(exception3);
-				Exception exception1 = exception3;
-				this.Exception = new Exception("zalvilix.sql.sqlcredentials(customerid) - " + exception1.ToString());
+				ProjectData.SetProjectError(exception);
+				this.Exception = new Exception("zalvilix.sql.sqlcredentials(customerid) - " + exception.ToString());
 				ProjectData.ClearProjectError();
 			}
 		}
@@ -189,15 +187,15 @@ namespace zalvilix.sql
 		/// </summary>
 		private void GetConnectionStringProperties(string ConnectionString, ref string Username, ref string Password, ref string DatabaseName)
 		{
-			int num = ConnectionString.IndexOf("User ID=");
-			int num1 = ConnectionString.IndexOf(";", num);
-			int num2 = ConnectionString.IndexOf("Password=");
-			int num3 = ConnectionString.IndexOf(";", num2);
-			int num4 = ConnectionString.IndexOf("Initial Catalog=");
-			int num5 = ConnectionString.IndexOf(";", num4);
-			Username = ConnectionString.Substring(num + 8, num1 - (num + 8));
-			Password = ConnectionString.Substring(num2 + 9, num3 - (num2 + 9));
-			DatabaseName = ConnectionString.Substring(num4 + 16, num5 - (num4 + 16));
+			int userStart = ConnectionString.IndexOf("User ID=");
+			int userEnd = ConnectionString.IndexOf(";", userStart);
+			int passwordStart = ConnectionString.IndexOf("Password=");
+			int passwordEnd = ConnectionString.IndexOf(";", passwordStart);
+			int catalogStart = ConnectionString.IndexOf("Initial Catalog=");
+			int catalogEnd = ConnectionString.IndexOf(";", catalogStart);
+			Username = ConnectionString.Substring(userStart + 8, userEnd - (userStart + 8));
+			Password = ConnectionString.Substring(passwordStart + 9, passwordEnd - (passwordStart + 9));
+			DatabaseName = ConnectionString.Substring(catalogStart + 16, catalogEnd - (catalogStart + 16));
 		}
 	}
 }
