@@ -290,7 +290,7 @@ Public Class clstblActivationCompanyFile_row
     Private proSQLReportsLocation As String = String.Empty
     Public Property SQLReportsLocation() As String
         Get
-            Return DirectCast(proSQLReportsLocation, String)
+            Return proSQLReportsLocation
         End Get
         Set(ByVal Value As String)
             proSQLReportsLocation = Value
@@ -303,7 +303,7 @@ Public Class clstblActivationCompanyFile_row
     Private proLastUsed_SSO As Date = New Date(1990, 1, 1, 0, 0, 0)
     Public Property SSO_LastUsed() As Date
         Get
-            Return DirectCast(proLastUsed_SSO, Date)
+            Return proLastUsed_SSO
         End Get
         Set(ByVal Value As Date)
             proLastUsed_SSO = Value
@@ -312,7 +312,7 @@ Public Class clstblActivationCompanyFile_row
     Private proModifiedDate As Date = New Date(1990, 1, 1, 0, 0, 0)
     Public Property ModifiedDate() As Date
         Get
-            Return DirectCast(proModifiedDate, Date)
+            Return proModifiedDate
         End Get
         Set(ByVal Value As Date)
             proModifiedDate = Value
@@ -321,7 +321,7 @@ Public Class clstblActivationCompanyFile_row
     Private proModifiedBy As Integer = -1
     Public Property ModifiedBy() As Integer
         Get
-            Return DirectCast(proModifiedBy, Integer)
+            Return proModifiedBy
         End Get
         Set(ByVal Value As Integer)
             proModifiedBy = Value
@@ -329,7 +329,7 @@ Public Class clstblActivationCompanyFile_row
     End Property
     Public Property CustomerID() As Integer
         Get
-            Return DirectCast(proCustomerID, Integer)
+            Return proCustomerID
         End Get
         Set(ByVal Value As Integer)
             proCustomerID = Value
@@ -338,7 +338,7 @@ Public Class clstblActivationCompanyFile_row
     Private proInstanceName As String = String.Empty
     Public Property InstanceName() As String
         Get
-            Return DirectCast(proInstanceName, String)
+            Return proInstanceName
         End Get
         Set(ByVal Value As String)
             proInstanceName = Value
@@ -347,7 +347,7 @@ Public Class clstblActivationCompanyFile_row
     Private proIPAddress As String = String.Empty
     Public Property IPAddress() As String
         Get
-            Return DirectCast(proIPAddress, String)
+            Return proIPAddress
         End Get
         Set(ByVal Value As String)
             proIPAddress = Value
@@ -356,7 +356,7 @@ Public Class clstblActivationCompanyFile_row
     Private proPortNumber As String = String.Empty
     Public Property PortNumber() As String
         Get
-            Return DirectCast(proPortNumber, String)
+            Return proPortNumber
         End Get
         Set(ByVal Value As String)
             proPortNumber = Value
@@ -365,7 +365,7 @@ Public Class clstblActivationCompanyFile_row
     Private proActivatedDate As Date = New Date(1990, 1, 1, 0, 0, 0)
     Public Property ActivatedDate() As Date
         Get
-            Return DirectCast(proActivatedDate, Date)
+            Return proActivatedDate
         End Get
         Set(ByVal Value As Date)
             proActivatedDate = Value
@@ -374,7 +374,7 @@ Public Class clstblActivationCompanyFile_row
     Private proInternalIPV4Addr As String = String.Empty
     Public Property InternalIPV4Addr() As String
         Get
-            Return DirectCast(proInternalIPV4Addr, String)
+            Return proInternalIPV4Addr
         End Get
         Set(ByVal Value As String)
             proInternalIPV4Addr = Value
@@ -383,7 +383,7 @@ Public Class clstblActivationCompanyFile_row
     Private proExternalIPV4Addr As String = String.Empty
     Public Property ExternalIPV4Addr() As String
         Get
-            Return DirectCast(proExternalIPV4Addr, String)
+            Return proExternalIPV4Addr
         End Get
         Set(ByVal Value As String)
             proExternalIPV4Addr = Value
@@ -393,7 +393,7 @@ Public Class clstblActivationCompanyFile_row
     Private proAgentAlive As Date = New Date(1990, 1, 1, 0, 0, 0)
     Public Property AgentAlive() As Date
         Get
-            Return DirectCast(proAgentAlive, Date)
+            Return proAgentAlive
         End Get
         Set(ByVal Value As Date)
             proAgentAlive = Value
