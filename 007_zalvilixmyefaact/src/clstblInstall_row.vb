@@ -149,7 +149,7 @@ Public Class clstblInstall_row
 				.SqlDbType = SqlDbType.DateTime
 				' Only the date part is compared, so 1/1/1990 at any time of day is also sent as
 				' NULL.
-				If (CDate(proComplete)).Date = (#1/1/1990#).Date Then
+				If proComplete.Date = (#1/1/1990#).Date Then
 					.SqlValue = DBNull.Value
 				Else
 					.SqlValue = proComplete
