@@ -204,7 +204,7 @@ Public Class frmSendHours
             chkAllUsers.Enabled = False
             tvEmployeeswithHours.Nodes.Clear()
 
-            'IPOS16 Gives users the option to resend messages previously sent rather than just those not sent.
+            'Gives users the option to resend messages previously sent rather than just those not sent.
             If chkResendHours.Checked And DPStartDate.Visible Then
                 SkipExportStatus = "ALL"
                 StartDate = DPStartDate.Value.ToShortDateString
@@ -270,7 +270,7 @@ Public Class frmSendHours
         Try
             tvSubConwithHours.Nodes.Clear()
 
-            'IPOS16 Gives users the option to resend messages previously sent rather than just those not sent.
+            'Gives users the option to resend messages previously sent rather than just those not sent.
             If chkResendHours.Checked And DPStartDate.Visible Then
                 SkipExportStatus = "ALL"
                 StartDate = DPStartDate.Value.ToShortDateString
