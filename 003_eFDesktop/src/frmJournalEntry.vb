@@ -127,7 +127,7 @@ Public Class frmJournalEntry
                 .subSendJournalEntry()
             End With
             If _JE.Exception IsNot Nothing Then
-                Me.Exception = New Exception(_JE.Exception.Message.ToString)
+                Me.Exception = New Exception(_JE.Exception.Message)
                 lblMessage.Text = "Verify posting account setup found in top section of eFC Account Allocations"
                 ' Exception here is the form's field, so the Catch below reports the handler's
                 ' message.

@@ -82,7 +82,7 @@ Partial Public Class frmProcessingSchedule
                             Dim parms As New parms From {
                                     New parm("PeriodEndDate", SqlDbType.DateTime, CStr(Row.Cells(3).Value)),
                                     New parm("PeriodStatus", SqlDbType.NVarChar, "QB Import Complete"),
-                                    New parm("PreviousStatus", SqlDbType.NVarChar, CStr(PreviousStatus))
+                                    New parm("PreviousStatus", SqlDbType.NVarChar, PreviousStatus)
                                 }
                             Dim dr As IDataReader
                             dr = eFAACT.GetData(DBName, "efs_UPDProcessingScheduleStatus", parms)
@@ -239,7 +239,7 @@ Partial Public Class frmProcessingSchedule
                             Dim parms As New parms From {
                                     New parm("PeriodEndDate", SqlDbType.DateTime, CStr(Row.Cells(3).Value)),
                                     New parm("PeriodStatus", SqlDbType.NVarChar, "GL Resync Complete"),
-                                    New parm("PreviousStatus", SqlDbType.NVarChar, CStr(PreviousStatus))
+                                    New parm("PreviousStatus", SqlDbType.NVarChar, PreviousStatus)
                                 }
                             Dim dr As IDataReader
                             dr = eFAACT.GetData(DBName, "efs_UPDProcessingScheduleStatus", parms)

@@ -777,7 +777,7 @@ Public Class frmReports
     Private Sub CheckChildren(ByRef Node As TreeNode, ByVal Check As Boolean)
         For Each n As TreeNode In Node.Nodes
             ' Each assignment raises AfterCheck for that child.
-            n.Checked = CBool(Check)
+            n.Checked = Check
             Call CheckChildren(n, Check)
         Next
     End Sub
@@ -986,7 +986,7 @@ Public Class frmReports
                         ExcelCount += 1
                         x.Checked = False
                         'IC reports have set end dates passed to them, so the dtpicker needs to reset for subsequent chart
-                        If chartName = "efs_ProvisionalRate" Then ExcelArray(0) = CDate(MaxSessionStartEnd("End", dtpEnd.Value).Date)
+                        If chartName = "efs_ProvisionalRate" Then ExcelArray(0) = MaxSessionStartEnd("End", dtpEnd.Value).Date
                     Else
                         lblStatus.Text = "Reports still checked are not yet available in Excel."
                     End If

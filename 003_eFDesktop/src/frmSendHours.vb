@@ -233,7 +233,7 @@ Public Class frmSendHours
                 ' A star after the first character marks hours outside the entry period; a star in
                 ' first position is not counted. The label is hidden again only on form load, so
                 ' it stays shown through later reloads.
-                If DR.GetString(DR.GetOrdinal("EmployeeName")).ToString.LastIndexOf("*") > 0 Then
+                If DR.GetString(DR.GetOrdinal("EmployeeName")).LastIndexOf("*") > 0 Then
                     lblOutsidePeriod.Visible = True
                 End If
                 i = i + 1
@@ -294,7 +294,7 @@ Public Class frmSendHours
             While DR.Read
                 SubConListLabel.Text = "Sub/Con with bill to send"
                 tvSubConwithHours.Nodes.Add(DR.GetString(DR.GetOrdinal("EmployeeListID")), DR.GetString(DR.GetOrdinal("EmployeeName")), 1, 1)
-                If DR.GetString(DR.GetOrdinal("EmployeeName")).ToString.LastIndexOf("*") > 0 Then
+                If DR.GetString(DR.GetOrdinal("EmployeeName")).LastIndexOf("*") > 0 Then
                     'tag used to indicate that hours are outside of hours entry period.
                     lblOutsidePeriod.Visible = True
                 End If
