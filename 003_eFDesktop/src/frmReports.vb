@@ -615,7 +615,7 @@ Public Class frmReports
                 Dim invvchr As New clsInvoiceVoucher(n.Name)
                 If n.Name Like "Type=Invoice;*" Then
                     'verify Invoice Report
-                    verified = reportVerification.ReportVerified(60)
+                    verified = reportVerification.ReportVerified(eFAACTReports.Invoice)
                     rptFileName = New FileInfo(curDir & "\LegacyReports\eF5000.rpt")
                     rptTitle = "Invoice For " & n.Text
                     ' Invoice prep runs before the report loads. It receives the same user and

@@ -276,9 +276,9 @@ Module modGlobal
             With eFCommand
                 .CommandText = CommandText
                 .CommandType = CommandType
-                ' CommandType 4 is StoredProcedure. The parameter is attached only when
-                ' CommandParm has at least two entries and the first is not Nothing.
-                If CommandType = 4 And max > 0 And Not IsNothing(CommandParm(0)) Then .Parameters.Add(objOleParam)
+                ' For a stored procedure the parameter is attached only when CommandParm has
+                ' at least two entries and the first is not Nothing.
+                If CommandType = System.Data.CommandType.StoredProcedure And max > 0 And Not IsNothing(CommandParm(0)) Then .Parameters.Add(objOleParam)
             End With
 
             Try
@@ -680,9 +680,9 @@ Module modGlobal
                 If Not IsNothing(CommandParm) And iMax > 0 Then
                     ' With two entries only the first Date parameter is added; with three entries
                     ' both are added. Either way the second entry must not be Nothing.
-                    If CommandType = 4 And iMax = 1 And Not IsNothing(CommandParm(1)) Then
+                    If CommandType = System.Data.CommandType.StoredProcedure And iMax = 1 And Not IsNothing(CommandParm(1)) Then
                         .Parameters.Add(objOleParam)
-                    ElseIf CommandType = 4 And iMax = 2 And Not IsNothing(CommandParm(1)) Then
+                    ElseIf CommandType = System.Data.CommandType.StoredProcedure And iMax = 2 And Not IsNothing(CommandParm(1)) Then
                         .Parameters.Add(objOleParam)
                         .Parameters.Add(objOleParam1)
                     End If
