@@ -813,7 +813,6 @@ Public Class frmReports
     ''' </summary>
     Public Function fnGetMinSessionAPPStartWithinParmDate(ByVal SelectedStartDate As DateTime) As Date
         fnGetMinSessionAPPStartWithinParmDate = Date.Now
-        Dim Exception As Exception = Nothing
         Try
             Dim p = New zalvilix.web.package.parms
             With p
@@ -825,8 +824,7 @@ Public Class frmReports
             End While
 
         Catch ex As Exception
-            Exception = ex
-            SubErrHandler(Exception.Message, , Exception.Source, "", MessageBoxIcon.Exclamation, True)
+            SubErrHandler(ex.Message, , ex.Source, "", MessageBoxIcon.Exclamation, True)
 
         End Try
     End Function

@@ -140,7 +140,6 @@ Module modGlobal
     Public Function ProcessIsRunning(ProcessName As String)
 
         ProcessIsRunning = False
-        Dim ex As System.Exception = Nothing
         Try
             dim parms as zalvilix.web.package.parms = new zalvilix.web.package.parms
             parms.add(New zalvilix.Web.Package.parm("ProcessName", sqldbtype.nvarchar, ProcessName))
@@ -151,8 +150,7 @@ Module modGlobal
                 ProcessIsRunning = True
             Loop
 
-        Catch e As System.Exception
-            ex = e
+        Catch ex As System.Exception
             SubErrHandler(ex.Message, Source:=ex.Source, Display:=True)
             ' On an error the result stays False, and bCancel is set so the caller can stop.
             bCancel = True
