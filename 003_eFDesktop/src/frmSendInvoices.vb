@@ -40,8 +40,7 @@ Public Class frmSendInvoices
                     lblStatus.Text = "All invoices within the past " & MyBackDays & " days have been sent."
                 End If
             Else
-                Dim ex3 As New Exception(Exception.Message)
-                Exception = ex3
+                Exception = New Exception(Exception.Message)
                 Throw Exception
 
             End If
@@ -123,23 +122,19 @@ Public Class frmSendInvoices
 
     Private Function MaintainCalcSI() As String
         Dim Result As String = Nothing
-        Dim Exception As Exception = Nothing
         Try
 
         Catch ex As Exception
-            Exception = ex
-            SubErrHandler(Exception.Message, 0, Exception.Source, "", MessageBoxIcon.Error, True, True)
+            SubErrHandler(ex.Message, 0, ex.Source, "", MessageBoxIcon.Error, True, True)
         End Try
         Return Result
     End Function
 
     Private Function GetARCount() As Integer
         Dim Result As Integer = 0
-        Dim Exception As Exception = Nothing
         Try
         Catch e As Exception
-            Exception = e
-            SubErrHandler(Exception.Message, 0, Exception.Source, "", MessageBoxIcon.Error, False, True)
+            SubErrHandler(e.Message, 0, e.Source, "", MessageBoxIcon.Error, False, True)
         End Try
         Return Result
     End Function
@@ -252,7 +247,6 @@ Public Class frmSendInvoices
     End Sub
 
     Private Sub btnSend_Click(sender As Object, e As EventArgs) Handles btnSend.Click
-        Dim ex3 As Exception = Nothing
 
         Me.Cursor = Cursors.WaitCursor
         ' Commits a pending checkbox edit so the last tick is seen in Cells(0).
@@ -279,16 +273,15 @@ Public Class frmSendInvoices
                     ARAccountListID = gridRow.Cells(8).Value
                     SubSendInvoicestoQB(CustJobListID, ARAccountListID, strInvoiceNbr, SessionID, InvoiceEnd)
                     If Not Exception Is Nothing Then
-                        ex3 = Exception
 
                         ' An "Invoice sent..." message means QuickBooks took the invoice but the
                         ' billable sync did not finish.
-                        If ex3.Message Like "Invoice sent*" Then
+                        If Exception.Message Like "Invoice sent*" Then
                             BillableNotUpdatedOverall = True
                         End If
                         ' Rows after this one are not attempted; rows already sent had their tick
                         ' cleared.
-                        Throw ex3
+                        Throw Exception
                     Else
                         ' Unticking keeps a sent row from going out again if the loop is rerun
                         ' before the grid refills.
@@ -313,8 +306,7 @@ Public Class frmSendInvoices
             Else
                 lblStatus.Text = "Invoice to QuickBooks - Unsuccessful"
             End If
-            ex3 = ex
-            SubErrHandler(ex3.Message, 0, ex3.Source, "", MessageBoxIcon.Error, True, True)
+            SubErrHandler(ex.Message, 0, ex.Source, "", MessageBoxIcon.Error, True, True)
             If BillableNotUpdatedOverall = True Then FillGrid()
         End Try
     End Sub
