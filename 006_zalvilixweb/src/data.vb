@@ -92,7 +92,7 @@ Public Class data
       ' With no rows, Load is skipped, so the table comes back with no columns rather than an
       ' empty schema.
       If sqlreader.HasRows Then
-        oDataTable.Load(CType(sqlreader, IDataReader))
+        oDataTable.Load(sqlreader)
       End If
     Catch ex As Exception
       ' The full text of the original error, including its stack trace, is copied into the
@@ -190,7 +190,7 @@ Public Class data
         ' it after the last one. That close is what ends this loop.
         Do Until sqlreader.IsClosed
           Dim oDT As New DataTable
-          oDT.Load(CType(sqlreader, IDataReader))
+          oDT.Load(sqlreader)
           oDataSet.Tables.Add(oDT)
         Loop
       End If
