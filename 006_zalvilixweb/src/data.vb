@@ -62,17 +62,17 @@ Public Class data
                   .Value = CDbl(Parms.Item(nParm).Value)
                 Case SqlDbType.Image
                 Case SqlDbType.NChar, SqlDbType.NText, SqlDbType.NVarChar
-                  .Value = CStr(Parms.Item(nParm).Value)
+                  .Value = Parms.Item(nParm).Value
                 Case SqlDbType.Real
                 Case SqlDbType.SmallDateTime
                 Case SqlDbType.SmallMoney
                 Case SqlDbType.Text
-                  .Value = CStr(Parms.Item(nParm).Value)
+                  .Value = Parms.Item(nParm).Value
                 Case SqlDbType.Timestamp
                 Case SqlDbType.TinyInt
                 Case SqlDbType.VarBinary
                 Case SqlDbType.VarChar
-                  .Value = CStr(Parms.Item(nParm).Value)
+                  .Value = Parms.Item(nParm).Value
                 Case SqlDbType.UniqueIdentifier
                   ' The text must be in a format the Guid constructor accepts, otherwise the
                   ' call fails with a FormatException.
@@ -158,17 +158,17 @@ Public Class data
                   .Value = CDbl(Parms.Item(nParm).Value)
                 Case SqlDbType.Image
                 Case SqlDbType.NChar, SqlDbType.NText, SqlDbType.NVarChar
-                  .Value = CStr(Parms.Item(nParm).Value)
+                  .Value = Parms.Item(nParm).Value
                 Case SqlDbType.Real
                 Case SqlDbType.SmallDateTime
                 Case SqlDbType.SmallMoney
                 Case SqlDbType.Text
-                  .Value = CStr(Parms.Item(nParm).Value)
+                  .Value = Parms.Item(nParm).Value
                 Case SqlDbType.Timestamp
                 Case SqlDbType.TinyInt
                 Case SqlDbType.VarBinary
                 Case SqlDbType.VarChar
-                  .Value = CStr(Parms.Item(nParm).Value)
+                  .Value = Parms.Item(nParm).Value
                 Case SqlDbType.UniqueIdentifier
                   .Value = New Guid(Parms.Item(nParm).Value)
               End Select
@@ -253,17 +253,17 @@ Public Class data
                   .Value = CDbl(Parms.Item(nParm).Value)
                 Case SqlDbType.Image
                 Case SqlDbType.NChar, SqlDbType.NText, SqlDbType.NVarChar
-                  .Value = CStr(Parms.Item(nParm).Value)
+                  .Value = Parms.Item(nParm).Value
                 Case SqlDbType.Real
                 Case SqlDbType.SmallDateTime
                 Case SqlDbType.SmallMoney
                 Case SqlDbType.Text
-                  .Value = CStr(Parms.Item(nParm).Value)
+                  .Value = Parms.Item(nParm).Value
                 Case SqlDbType.Timestamp
                 Case SqlDbType.TinyInt
                 Case SqlDbType.VarBinary
                 Case SqlDbType.VarChar
-                  .Value = CStr(Parms.Item(nParm).Value)
+                  .Value = Parms.Item(nParm).Value
                 Case SqlDbType.UniqueIdentifier
                   .Value = New Guid(Parms.Item(nParm).Value)
               End Select
@@ -329,17 +329,17 @@ Public Class data
                   .Value = CDbl(Parms.Item(nParm).Value)
                 Case SqlDbType.Image
                 Case SqlDbType.NChar, SqlDbType.NText, SqlDbType.NVarChar
-                  .Value = CStr(Parms.Item(nParm).Value)
+                  .Value = Parms.Item(nParm).Value
                 Case SqlDbType.Real
                 Case SqlDbType.SmallDateTime
                 Case SqlDbType.SmallMoney
                 Case SqlDbType.Text
-                  .Value = CStr(Parms.Item(nParm).Value)
+                  .Value = Parms.Item(nParm).Value
                 Case SqlDbType.Timestamp
                 Case SqlDbType.TinyInt
                 Case SqlDbType.VarBinary
                 Case SqlDbType.VarChar
-                  .Value = CStr(Parms.Item(nParm).Value)
+                  .Value = Parms.Item(nParm).Value
                 Case SqlDbType.UniqueIdentifier
                   .Value = New Guid(Parms.Item(nParm).Value)
               End Select
