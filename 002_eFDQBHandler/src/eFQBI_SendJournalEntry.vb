@@ -162,7 +162,7 @@ Public Class eFQBI_SendJournalEntry
                 End If
                 ' Under Option Compare Text, "> """ is true for any non-empty string, so the
                 ' entity is set only when a TaskListID is present.
-                If CStr(dr.GetString(dr.GetOrdinal("TaskListID"))) > "" Then
+                If dr.GetString(dr.GetOrdinal("TaskListID")) > "" Then
                     JournalLine.JournalDebitLine.EntityRef.ListID.SetValue(dr.GetString(dr.GetOrdinal("TaskListID")))
 
                 End If
