@@ -39,7 +39,7 @@ Public Class eFQBI_SendInvoices
                     ' BuildInvoiceAddRq catches its own errors and only sets Exception, so failure
                     ' has to be detected here.
                     If Not Exception Is Nothing Or bCancel Then
-                        Exception = New Exception("Invoice Nbr " & InvoiceNbr & " could not be sent.   " & Exception.Message.ToString)
+                        Exception = New Exception("Invoice Nbr " & InvoiceNbr & " could not be sent.   " & Exception.Message)
                         Throw Exception
                     Else
                         If QBInterface.sessionManager Is Nothing Then
