@@ -221,7 +221,6 @@ Public Class eFQBI_SendExpenses
                     End If
                 Else
                     'Write the allowable expenses
-                    'SS-1301
                     'If the travel type is Allowance or Mileage, then the total will include Tax and the eFAACT unallowable is sure set to zero in the expense report.
                     'This is required for the J.E. program that marks Allowance or Mileage, the "1" in position 60 of the GLDescription
                     If dr.GetValue(dr.GetOrdinal("TravelTypeID")) = 2 Or dr.GetValue(dr.GetOrdinal("TravelTypeID")) = 3 Then
@@ -520,8 +519,7 @@ Public Class eFQBI_SendExpenses
                 ' As a result, the apostrophe can not be inserted if an approver has 
                 ' entered an apostrophe when declining an invoice.
                 '
-                '06/30/21 SS-1063
-                '08/02/21 task# 202106271029: fix error on send expenses is legacy data was
+                '08/02/21 fix error on send expenses is legacy data was
 
 
 

@@ -884,7 +884,7 @@ Public Class eFQBI_SendHours
                     Else
                         ORItemLineAddListElement.ItemLineAdd.BillableStatus.SetValue(ENBillableStatus.bsNotBillable)
                     End If
-                ElseIf ContractType = "LOC" Then '#2377 Force Billable Option for converted LOC
+                ElseIf ContractType = "LOC" Then 'Force Billable Option for converted LOC
                     ORItemLineAddListElement.ItemLineAdd.BillableStatus.SetValue(ENBillableStatus.bsNotBillable)
                 ElseIf ContractType = "FFP" Then
                     ORItemLineAddListElement.ItemLineAdd.BillableStatus.SetValue(ENBillableStatus.bsNotBillable)
