@@ -138,6 +138,7 @@ Public Class QBInterfaceActivity
                 Or UCase(ex.Message).Contains("NOT OPEN") _
                 Or Err.Number = -2147220458 _
                 Or Err.Number = -2147220457 Then
+                SubReleaseQBConnection()
                 ' A non-empty location means a specific file path was requested.
                 If QBFileLocation > "" Then
                     RaiseEvent Status("QuickBooks not available, verify user QB file location setting")
@@ -151,6 +152,7 @@ Public Class QBInterfaceActivity
                 'on QBOpen, manually clear modal popup message box
                 RaiseEvent Status("Please close all QuickBooks notification forms, then restart process.")
                 ListException = New System.Exception("Please close all QuickBooks notification forms, then restart process.")
+                SubReleaseQBConnection()
             ElseIf Err.Number = -2147220454 Then
                 'QBFC not enabled - only because of version mismatch
                 RaiseEvent Status("eFAACT cannot access your QuickBooks company file, see eFAACT setup Checklist for details.")
@@ -165,9 +167,10 @@ Public Class QBInterfaceActivity
                 ' exception.
                 RaiseEvent Status("Authorize the latest eFAACT QuickBooks security certificate (requires QB ADMIN login).")
                 ListException = New System.Exception("Authorize the latest eFAACT QuickBooks security certificate (requires QB ADMIN login).")
+                SubReleaseQBConnection()
             Else
-                ' Only this catch-all branch ends the session and closes the connection. The other
-                ' branches leave the session manager as it is.
+                ' This catch-all branch ends the session and closes the connection, as do the
+                ' not-open, modal and authentication branches.
                 RaiseEvent Status("QuickBooks cancelled. " & ex.Message)
                 If Not IsNothing(sessionManager) Then
                     sessionManager.EndSession()
@@ -180,6 +183,17 @@ Public Class QBInterfaceActivity
             bCancel = True
         End Try
 
+    End Sub
+
+    Private Sub SubReleaseQBConnection()
+        Try
+            sessionManager.EndSession()
+        Catch
+        End Try
+        Try
+            sessionManager.CloseConnection()
+        Catch
+        End Try
     End Sub
     ''' <summary>
     ''' Must run after Vers is set. The message set is created with that version for the US edition.
@@ -196,6 +210,7 @@ Public Class QBInterfaceActivity
             requestMsgSet.Attributes.OnError = ENRqOnError.roeContinue
 
         Catch ex As Exception
+            ListException = ex
             SubErrHandler(ex.Message, 0, ex.Source, "", False, True)
             QBConnectError = True
         End Try
@@ -216,7 +231,7 @@ Public Class QBInterfaceActivity
             Dim colParams As New zalvilix.web.package.parms
             colParams.Add(New zalvilix.web.package.parm("eUserID", SqlDbType.NVarChar, fnDecrypt(GetSetting("Zalvilix", "eFAACT", "Key1", ""))))
             Dim dr As IDataReader = eFAACT.GetData("eFAACTSystem", "efs_GetUserQBFileLocation", colParams)
-            GetUserQBFileLocation = dr.GetString(dr.GetOrdinal("UserQBFileLocation"))
+            If dr.Read Then GetUserQBFileLocation = dr.GetString(dr.GetOrdinal("UserQBFileLocation"))
 
         Catch ex As Exception
             SubErrHandler(ex.Message, 0, ex.Source, "", False, True)
