@@ -86,9 +86,9 @@ Public Class clsUpdateEmployeeAccrual
         Exception = Nothing
         QBInterface.requestMsgSet.Attributes.OnError = ENRqOnError.roeContinue
 
+        Dim dr As IDataReader = Nothing
         Try
             Dim args As New zalvilix.web.package.parms
-            Dim dr As IDataReader
             dr = eFAACT.GetData(DBName, "wrs_EmpAccrualPolicy", args)
 
             Dim EmployeeRq As IEmployeeQuery
@@ -104,6 +104,8 @@ Public Class clsUpdateEmployeeAccrual
             Exception = ex
             SubErrHandler(Exception.Message, 0, Exception.Source, "", False, True)
             bCancel = True
+        Finally
+            If dr IsNot Nothing Then dr.Close()
         End Try
     End Sub
 
@@ -158,6 +160,7 @@ Public Class clsUpdateEmployeeAccrual
         Exception = Nothing
         QBInterface.requestMsgSet.Attributes.OnError = ENRqOnError.roeContinue
 
+        Dim dr As IDataReader = Nothing
         Try
 
             Dim HoursAccrued As Decimal
@@ -166,7 +169,6 @@ Public Class clsUpdateEmployeeAccrual
             Dim ConvertedMinutes As Short
 
             Dim args As New zalvilix.web.package.parms
-            Dim dr As IDataReader
             ' The same ListID is passed under both parameter names.
             args.Add(New zalvilix.web.package.parm("tcwEmpListID", SqlDbType.NVarChar, EmployeeRet.ListID.GetValue()))
             args.Add(New zalvilix.web.package.parm("EmployeeListID", SqlDbType.NVarChar, EmployeeRet.ListID.GetValue()))
@@ -191,11 +193,11 @@ Public Class clsUpdateEmployeeAccrual
                 Hours = System.Convert.ToInt16(Math.Truncate(HoursAccrued))
                 Minutes = Math.Round((HoursAccrued - Hours) * 60, 5)
 
-                ' Convert.ToInt16 rounds to the nearest whole number, not down. For example, 7.6
-                ' minutes becomes 8.
-                ConvertedMinutes = Convert.ToInt16(Minutes)
+                ' Minutes are truncated and the remainder becomes seconds. For example, 7.6
+                ' minutes becomes 7 minutes and 36 seconds.
+                ConvertedMinutes = Convert.ToInt16(Math.Truncate(Minutes))
                 Dim ConvertedSeconds As Short
-                ConvertedSeconds = Convert.ToInt16(Minutes - ConvertedMinutes)
+                ConvertedSeconds = Convert.ToInt16(Math.Truncate((Minutes - ConvertedMinutes) * 60))
 
 
                 EmployeeRq = QBInterface.requestMsgSet.AppendEmployeeModRq()
@@ -209,8 +211,8 @@ Public Class clsUpdateEmployeeAccrual
 
                 EmployeeRq.EmployeePayrollInfoMod.VacationHours.AccrualPeriod.SetValue(AccrualPeriod)
 
-                EmployeeRq.IncludeRetElementList.Add("EmployeeListID")
-                EmployeeRq.IncludeRetElementList.Add("EmployeeName")
+                EmployeeRq.IncludeRetElementList.Add("FirstName")
+                EmployeeRq.IncludeRetElementList.Add("LastName")
             Loop
 
 
@@ -218,6 +220,8 @@ Public Class clsUpdateEmployeeAccrual
             Exception = ex
             SubErrHandler(Exception.Message, 0, Exception.Source, "", False, True)
             bCancel = True
+        Finally
+            If dr IsNot Nothing Then dr.Close()
         End Try
     End Sub
 
