@@ -70,6 +70,7 @@ Public Class eFQBI_ProcessList
             End If
             QBInterface.SetUpRequest()
             If QBInterface.QBConnectError Then
+                Exception = New Exception(QBInterface.ListException.Message)
                 Throw Exception
             End If
 
@@ -270,6 +271,7 @@ Public Class eFQBI_ProcessList
     End Function
     Private Sub SendQBRequestforEmployeeMod()
 
+        Dim dr As IDataReader = Nothing
         Try
             ' The message set is shared with the list queries, so it is emptied first and this
             ' batch carries only employee adds and modifies.
@@ -283,7 +285,6 @@ Public Class eFQBI_ProcessList
             Dim brc As Integer = 0
             Dim strstatus As String = Nothing
             Dim p As New parms
-            Dim dr As IDataReader
             dr = eFAACT.GetData(DBName, "ef_qbi_employee_get", p)
 
 
@@ -392,6 +393,9 @@ Public Class eFQBI_ProcessList
             Exception = ex
             SubErrHandler(Exception.Message, 0, Exception.Source, "", False, True)
             ActionCancelled = Exception.Message
+        Finally
+            If Not IsNothing(dr) Then dr.Close()
+            If Not IsNothing(QBInterface.requestMsgSet) Then QBInterface.requestMsgSet.ClearRequests()
         End Try
 
 
@@ -486,6 +490,8 @@ Public Class eFQBI_ProcessList
         Catch ex As Exception
             Exception = ex
             SubErrHandler(Exception.Message, 0, Exception.Source, "", False, True)
+        Finally
+            If Not IsNothing(QBInterface.requestMsgSet) Then QBInterface.requestMsgSet.ClearRequests()
         End Try
     End Sub
     ''' <summary>
