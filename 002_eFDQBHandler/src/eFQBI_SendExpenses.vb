@@ -135,7 +135,10 @@ Public Class eFQBI_SendExpenses
 
             QBInterface.SetUpRequest()
 
-            If QBInterface.QBConnectError Then Throw Exception
+            If QBInterface.QBConnectError Then
+                Exception = New Exception(QBInterface.ListException.Message)
+                Throw Exception
+            End If
             QBInterface.requestMsgSet.ClearRequests()
             ' roeContinue lets QuickBooks process every request in the batch even when one is
             ' rejected. Each response is then checked on its own in SubResponseExpense.
@@ -301,13 +304,17 @@ Public Class eFQBI_SendExpenses
                 If UnallowableExpense Then
                     ' Card total for the report, later offset on its bill or credit. For travel
                     ' types 2 and 3, eTotal already holds TotalReceipts at this point.
-                    TotalCCExpenseTabEntry = Decimal.Add(TotalCCExpenseTabEntry, eTotal)
+                    If eTotal = -1 Then
+                        TotalCCExpenseTabEntry = Decimal.Add(TotalCCExpenseTabEntry, ExpAmount)
+                    Else
+                        TotalCCExpenseTabEntry = Decimal.Add(TotalCCExpenseTabEntry, eTotal)
+                    End If
                     'One expense line for the expense report for the CC Charge offset
                     If ExpAmount >= 0 Then
                         CCardAddRq = QBInterface.requestMsgSet.AppendCreditCardChargeAddRq
 
                         If eTotal = -1 Then
-                            CCExpenseLine(dr, eTotal, "Allowable", CCardAddRq)
+                            CCExpenseLine(dr, ExpAmount, "Allowable", CCardAddRq)
                         Else
                             If dr.GetValue(dr.GetOrdinal("TravelTypeID")) = 2 Or dr.GetValue(dr.GetOrdinal("TravelTypeID")) = 3 Then
                                 eTax = CDec(dr.GetValue(dr.GetOrdinal("TotalTax")))
@@ -481,7 +488,7 @@ Public Class eFQBI_SendExpenses
         ORItemLineAddListElement2.ItemLineAdd.CustomerRef.ListID.SetValue(dr.GetString(dr.GetOrdinal("TaskListID")))
         ' For travel type 3 the Allowable line also carries Quantity, with the Rate as Cost.
         If dr.GetValue(dr.GetOrdinal("TravelTypeID")) = 3 And txntype = "Allowable" Then
-            If Not IsNothing(dr.GetValue(dr.GetOrdinal("Quantity"))) Then
+            If Not IsNothing(dr.GetValue(dr.GetOrdinal("Quantity"))) And Not IsDBNull(dr.GetValue(dr.GetOrdinal("Quantity"))) And Not IsDBNull(dr.GetValue(dr.GetOrdinal("Rate"))) Then
                 Dim RateValue As Decimal
                 RateValue = CDec(dr.GetValue(dr.GetOrdinal("Rate")))
                 ORItemLineAddListElement2.ItemLineAdd.Quantity.SetValue(dr.GetValue(dr.GetOrdinal("Quantity")))
@@ -745,14 +752,12 @@ Public Class eFQBI_SendExpenses
             For responseValue = 0 To responseList.Count - 1
                 'Check each error 
                 'If the error has to do with the date in QuickBooks, the error will have to be fixed, and the
-                'process will have to be resumed, so set Responsevalue high so that the  process terminates
+                'process will have to be resumed, so the run is marked invalid
                 'and returns an error back to the calling menu item.
                 response = responseList.GetAt(responseValue)
-                ' Setting responseValue to Count ends the loop after this response. Later
-                ' responses are not interpreted, so ids of later successful requests are not
-                ' written back in this run.
+                ' The loop goes on after this response, so ids of later successful requests are
+                ' still written back in this run.
                 If response.StatusCode = 3171 Or response.StatusCode = 3161 Then
-                    responseValue = responseList.Count
                     responseMessage = "Expense report has been entered with a date that is on or before the QuickBooks closing date of the company."
                     responseAction = "In QuickBooks, remove the password for editing transactions on or before the closing date, then try again."
                     Dim parms As New parms
@@ -848,6 +853,7 @@ Public Class eFQBI_SendExpenses
             End If
         Catch ex As Exception
             Exception = ex
+            InvalidExpenses = True
             SubErrHandler(Exception.Message, 0, Exception.Source, "", False, True)
         End Try
     End Sub
@@ -867,7 +873,7 @@ Public Class eFQBI_SendExpenses
             Dim CCardAddRq As ICreditCardChargeAdd
 
             Dim ExpBillAddListElement1 As IORItemLineAdd
-            Dim ExpCCardAddListElement1 As IORItemLineAdd
+            Dim ExpCCardAddListElement1 As IExpenseLineAdd
 
             ' RNbr indexes the saved request set because responses come back in the same order as
             ' the requests.
@@ -908,7 +914,7 @@ Public Class eFQBI_SendExpenses
 
                 ElseIf UCase(requestMsgSet.RequestList.GetAt(RNbr).Detail.Type.GetAsString) = "CreditCardChargeAdd" Then
                     CCardAddRq = CType(requestMsgSet.RequestList.GetAt(RNbr).Detail, ICreditCardChargeAdd)
-                    ExpCCardAddListElement1 = CCardAddRq.ORItemLineAddList.GetAt(0)
+                    ExpCCardAddListElement1 = CCardAddRq.ExpenseLineAddList.GetAt(0)
                     InvoiceDescription = "QuickBooks rejected expense FOR " & EmpName
                     'Complete the message that displays the invoice that caused the failure.
                     DeletedQBExpense = False
@@ -917,8 +923,8 @@ Public Class eFQBI_SendExpenses
                         If Not CCardAddRq.TxnDate Is Nothing Then
                             InvoiceDescription &= " DATE: " & CCardAddRq.TxnDate.GetValue
                         End If
-                        If Not ExpCCardAddListElement1.ItemLineAdd.Amount Is Nothing Then
-                            InvoiceDescription &= " AMT: " & ExpCCardAddListElement1.ItemLineAdd.Amount.GetValue
+                        If Not ExpCCardAddListElement1.Amount Is Nothing Then
+                            InvoiceDescription &= " AMT: " & ExpCCardAddListElement1.Amount.GetValue
                         End If
                     End If
                     sErrorMsg = StatusMsg & ": Validate Expense components including UNAllowable Item when applicable."

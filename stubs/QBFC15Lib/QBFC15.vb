@@ -252,6 +252,7 @@ End Interface
 Public Interface IExpenseLineAddList
     Inherits IQBBase
     Function Append() As IExpenseLineAdd
+    Function GetAt(index As Integer) As IExpenseLineAdd
 End Interface
 
 Public Interface IGeneralSummaryReportQuery

@@ -381,6 +381,9 @@ Partial Friend Class QBNode
     Private Function GetAt_EmployeeRet(index As Integer) As IEmployeeRet Implements IEmployeeRetList.GetAt
         Return Item(index)
     End Function
+    Private Function GetAt_ExpenseLineAdd(index As Integer) As IExpenseLineAdd Implements IExpenseLineAddList.GetAt
+        Return Item(index)
+    End Function
     Private Function GetAt_ORItemLineAdd(index As Integer) As IORItemLineAdd Implements IORItemLineAddList.GetAt
         Return Item(index)
     End Function

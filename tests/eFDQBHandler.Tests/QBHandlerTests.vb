@@ -175,6 +175,56 @@ Public Class QBHandlerTests
         End Using
     End Sub
 
+    ''' <summary>Expense rows as ef_qbi_sendexpenses_get gives them: one travel-type-1 row of Dana Ortiz a call.</summary>
+    Private Shared Function ExpenseTable(data As DataSet) As DataTable
+        Return DataStandIn.Table(data, "ef_qbi_sendexpenses_get", "ExpenseGroupID", GetType(Integer), "EmployeeName", GetType(String),
+            "EmployeeListID", GetType(String), "VendorListID", GetType(String), "APAccountListID", GetType(String), "ExpenseReimbursementListID", GetType(String),
+            "CreditAccountListID", GetType(String), "Amount", GetType(Decimal), "ReceiptTotal", GetType(Decimal), "ExpenseReportTotal", GetType(Decimal),
+            "TravelTypeID", GetType(Integer), "TotalTax", GetType(Decimal), "TotalReceipts", GetType(Decimal), "Unallowable", GetType(Decimal),
+            "ReceiptTax", GetType(Decimal), "Purpose", GetType(String), "ContractType", GetType(String), "Receipt", GetType(String), "TravelDesc", GetType(String),
+            "EIListID", GetType(String), "TaskListID", GetType(String), "CostCenterID", GetType(Integer), "Quantity", GetType(Decimal), "Rate", GetType(Decimal),
+            "BillableStatus", GetType(String), "ClassListID", GetType(String), "TxnID", GetType(String), "WorkDate", GetType(Date), "ResetMsg", GetType(String))
+    End Function
+
+    Private Shared Sub AddExpense(t As DataTable, report As Integer, amount As Decimal, card As Object, receiptTotal As Decimal, reportTotal As Decimal, purpose As String, day As Date)
+        t.Rows.Add(report, "Dana Ortiz", Lid(40), Lid(51), Lid(3), Lid(7), card, amount, receiptTotal, reportTotal, 1, 0D, amount, 0D, 0D, purpose, "T&M",
+                   "r.jpg", DBNull.Value, Lid(62), Lid(31), 1, DBNull.Value, DBNull.Value, "Billable", "", DBNull.Value, day, "")
+    End Sub
+
+    <Fact>
+    Public Sub SendExpensesWritesBackTheBillsAfterOneOnAClosedDate()
+        Dim data As New DataSet
+        Dim rows = ExpenseTable(data)
+        AddExpense(rows, 101, 180D, DBNull.Value, 180D, 180D, "Hotel", #12/15/2025#)
+        AddExpense(rows, 103, 90D, DBNull.Value, 90D, 90D, "Meals", #11/16/2026#)
+        Using qb As New QBTestCompany(), service As New DataStandIn(data)
+            Dim send As New eFQBI_SendExpenses
+            send.QBRequests(Reader("ef_qbi_sendexpenses_get"), #11/1/2026#, #11/30/2026#)
+
+            Assert.StartsWith("Dana Ortiz expense reports did not send", send.ActionCancelled)
+            Dim bill = qb.Entries("Bill").Single(Function(e) e.Element("RefNumber")?.Value = "103")
+            Assert.Equal(bill.Element("TxnID").Value, CallsTo(service, "efs_UPDUserBillTXNID").Single()("TxnId"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SendExpensesPostsTheEnteredAmountOfAManualCardRow()
+        Dim data As New DataSet
+        Dim rows = ExpenseTable(data)
+        AddExpense(rows, 104, 120D, DBNull.Value, -1D, 170D, "Hotel", #11/16/2026#)
+        AddExpense(rows, 104, 50D, Lid(4), -1D, 170D, "Taxi", #11/16/2026#)
+        Using qb As New QBTestCompany(), service As New DataStandIn(data)
+            Dim send As New eFQBI_SendExpenses
+            send.QBRequests(Reader("ef_qbi_sendexpenses_get"), #11/1/2026#, #11/30/2026#)
+
+            Assert.Null(send.ActionCancelled)
+            Dim bill = qb.Entries("Bill").Single(Function(e) e.Element("RefNumber")?.Value = "104")
+            Assert.Equal({"120.00", "50.00", "-50.00"}, bill.Descendants("Amount").Select(Function(a) a.Value))
+            Dim charge = qb.Entries("CreditCardCharge").Single(Function(e) e.Element("RefNumber")?.Value = "104")
+            Assert.Equal("50.00", charge.Element("ExpenseLineRet").Element("Amount").Value)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub SendExpensesAddsBillsVendorCreditsAndCardChargesAndCredits()
         Dim data As New DataSet
