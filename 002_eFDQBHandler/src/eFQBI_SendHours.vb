@@ -36,6 +36,8 @@ Public Class eFQBI_SendHours
     Private EmployeeListID As String
     '******************
     Private TimeDecimal As Integer = 2
+    Private HrsTot As Decimal
+    Private PresentTimeID As Integer = Nothing
     ''' <summary>
     ''' Turns True once a row causes delete-and-add. Nothing in this class sets it back to False, so
     ''' every later row in this instance is added new instead of modified.
@@ -56,6 +58,8 @@ Public Class eFQBI_SendHours
             Exception = Nothing
             ActionCancelled = Nothing
             InvalidHours = False
+            HrsTot = 0
+            PresentTimeID = Nothing
 
             RaiseEvent Status("Validating QuickBooks connection...")
             QBInterface.SubQBConnect(processid)
@@ -71,6 +75,7 @@ Public Class eFQBI_SendHours
             End If
             QBInterface.SetUpRequest()
             If QBInterface.QBConnectError = True Then
+                Exception = New Exception(QBInterface.ListException.Message)
                 Throw Exception
             End If
 
@@ -157,6 +162,9 @@ Public Class eFQBI_SendHours
                                 End If
 
                                 IBillAdd.APAccountRef.ListID.SetValue(dr.GetValue(dr.GetOrdinal("APAccountListID")))
+                            Else
+                                Exception = New Exception(dr.GetValue(dr.GetOrdinal("EmployeeName")) & " must be connected to a Vendor to send a bill to QuickBooks.")
+                                Throw Exception
                             End If
                         End If
 
@@ -166,6 +174,7 @@ Public Class eFQBI_SendHours
                     Else
                         ' Time-entry failures do not stop the loop. ActionCancelled keeps only the
                         ' most recent failing employee.
+                        Exception = Nothing
                         SendHoursToQBasTimeCard(dr)
                         If Exception IsNot Nothing Then
                             ActionCancelled = dr.GetString(dr.GetOrdinal("EmployeeName")) & vbCrLf & Exception.Message
@@ -245,8 +254,6 @@ Public Class eFQBI_SendHours
             ' makes this a text comparison, not a numeric one.
             EmpTXNID = rs.GetString(rs.GetOrdinal("TxnID"))
             Dim EmpTimeID As Integer = rs.GetValue(rs.GetOrdinal("EmpTimeID"))
-            Dim HrsTot As Decimal
-            Dim PresentTimeID As Integer = Nothing
             Dim LineHrs As Decimal
             '
             '       eF timecard hours splitting section / changes begin
@@ -377,7 +384,7 @@ Public Class eFQBI_SendHours
                     End If
                     ' When both WDClassListID and ClassListID are set, ClassListID is applied last
                     ' and wins.
-                    If (Not rs.GetValue(rs.GetOrdinal("ClassListID")) Is DBNull.Value) And rs.GetValue(rs.GetOrdinal("ClassListID")) <> "SYSCLASS0000000000000000000000000000" Then
+                    If (Not rs.GetValue(rs.GetOrdinal("ClassListID")) Is DBNull.Value) AndAlso rs.GetValue(rs.GetOrdinal("ClassListID")) <> "SYSCLASS0000000000000000000000000000" Then
                         iTimeTrackingMod.ClassRef.ListID.SetValue(rs.GetString(rs.GetOrdinal("ClassListID")))
                     End If
                 Else
@@ -429,7 +436,7 @@ Public Class eFQBI_SendHours
                             iTimeTrackingAdd.Notes.SetValue(rs.GetString(rs.GetOrdinal("EmployeeName")) & "| consultant hours from eF TimeCard")
                         End If
                     End If
-                    If (Not rs.GetValue(rs.GetOrdinal("ClassListID")) Is DBNull.Value) And rs.GetValue(rs.GetOrdinal("ClassListID")) <> "SYSCLASS0000000000000000000000000000" Then
+                    If (Not rs.GetValue(rs.GetOrdinal("ClassListID")) Is DBNull.Value) AndAlso rs.GetValue(rs.GetOrdinal("ClassListID")) <> "SYSCLASS0000000000000000000000000000" Then
                         iTimeTrackingAdd.ClassRef.ListID.SetValue(rs.GetString(rs.GetOrdinal("ClassListID")))
                     End If
 
