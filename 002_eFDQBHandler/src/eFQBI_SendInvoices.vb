@@ -32,6 +32,7 @@ Public Class eFQBI_SendInvoices
         Else
             QBInterface.SetUpRequest()
             If QBInterface.QBConnectError Then
+                Exception = New Exception(QBInterface.ListException.Message)
                 Throw Exception
             Else
                 Try
@@ -125,6 +126,7 @@ Public Class eFQBI_SendInvoices
             .Add(New Parm("InvoiceNbr", SqlDbType.NVarChar, InvoiceNbr))
         End With
         Dim idr As IDataReader
+        TimeExists = False
         idr = eFAACT.GetData(DBName, "ef_qbi_sendinvoicetimecard_get", oParms0)
         While idr.Read
             Minutes = 0
@@ -194,6 +196,7 @@ Public Class eFQBI_SendInvoices
                                 End With
                                 Dim idr0 As IDataReader
                                 idr0 = eFAACT.GetData(DBName, "ef_qbi_sendinvoicehours_upd", oParms0)
+                                idr0.Close()
                             End If
                         End If
                     Else
@@ -218,6 +221,7 @@ Public Class eFQBI_SendInvoices
         Exception = Nothing
 
         Dim strListTypeAction As String = "InvoiceLineAdd"
+        Dim idr0 As IDataReader = Nothing
         Dim ListID As String, SIDesc As String, Amount As Decimal, Hours As Decimal, HourlyRate As Decimal, ServiceItem As String
         Try
             requestMsgSet = QBInterface.requestMsgSet
@@ -235,7 +239,6 @@ Public Class eFQBI_SendInvoices
                 .Add(New Parm("CustJobListID", SqlDbType.NVarChar, CustJobListID))
                 .Add(New Parm("InvoiceNbr", SqlDbType.NVarChar, InvoiceNbr))
             End With
-            Dim idr0 As IDataReader
             idr0 = eFAACT.GetData(DBName, "ef_qbi_sendinvoicedetail_get", oParms0)
             While idr0.Read
                 ListID = idr0.GetString(idr0.GetOrdinal("SIListID"))
@@ -260,6 +263,7 @@ Public Class eFQBI_SendInvoices
 
 
         Catch ex As Exception
+            If idr0 IsNot Nothing Then idr0.Close()
             Exception = ex
             SubErrHandler(ex.Message, 0, ex.Source, , , True)
         End Try
@@ -332,6 +336,7 @@ Public Class eFQBI_SendInvoices
                 End With
                 Dim idr0 As IDataReader
                 idr0 = eFAACT.GetData(DBName, "ef_qbi_sendinvoice_upd", oParms0)
+                idr0.Close()
             End If
         Catch ex As Exception
             Exception = ex
