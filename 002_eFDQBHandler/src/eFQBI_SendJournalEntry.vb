@@ -27,6 +27,7 @@ Public Class eFQBI_SendJournalEntry
     Public Sub subSendJournalEntry()
 
         Exception = Nothing
+        JELinecnt = 0
 
         RaiseEvent Status("Verifying QuickBooks connection...")
 
@@ -37,7 +38,10 @@ Public Class eFQBI_SendJournalEntry
         End If
 
         QBInterface.SetUpRequest()
-        If QBInterface.QBConnectError Then Throw Exception
+        If QBInterface.QBConnectError Then
+            Exception = New Exception(QBInterface.ListException.Message)
+            Throw Exception
+        End If
 
         Try
 
@@ -45,6 +49,7 @@ Public Class eFQBI_SendJournalEntry
             ' The pay liability account is looked up first. A LeaveAccrual entry replaces it with
             ' the leave liability account inside BuildJEAddRq.
             LaborLiabilityAcccount = GetPayLiabilityAcccount()
+            If Exception IsNot Nothing Then Exit Sub
 
             If JEType = "Reversal" Then
                 BuildJEReversalAddRq(LaborLiabilityAcccount)
@@ -120,6 +125,7 @@ Public Class eFQBI_SendJournalEntry
             ElseIf JEType = "LeaveAccrual" Then
                 procname = "efs_JournalEntry_LeaveAcc"
                 LaborLiabilityAcccountListID = GetLeaveLiabilityAcccount()
+                If Exception IsNot Nothing Then Exit Sub
                 JournalEntryAddRq.TxnDate.SetValue(JEEnd.Date)
 
             End If
@@ -140,6 +146,7 @@ Public Class eFQBI_SendJournalEntry
             Dim dr As IDataReader
             dr = eFAACT.GetData(DBName, procname, args)
 
+            Using dr
             Do While dr.Read
 
                 JELinecnt = JELinecnt + 1
@@ -178,6 +185,7 @@ Public Class eFQBI_SendJournalEntry
 
             Loop
             dr.Close()
+            End Using
 
         Catch ex As Exception
             Exception = ex
@@ -221,6 +229,7 @@ Public Class eFQBI_SendJournalEntry
             Dim dr As IDataReader
             dr = eFAACT.GetData(DBName, procname, args)
 
+            Using dr
             Do While dr.Read
 
                 JELinecnt = JELinecnt + 1
@@ -240,7 +249,9 @@ Public Class eFQBI_SendJournalEntry
 
                 End If
 
-                JournalLine.JournalCreditLine.EntityRef.ListID.SetValue(dr.GetString(dr.GetOrdinal("TaskListID")))
+                If dr.GetString(dr.GetOrdinal("TaskListID")) > "" Then
+                    JournalLine.JournalCreditLine.EntityRef.ListID.SetValue(dr.GetString(dr.GetOrdinal("TaskListID")))
+                End If
 
                 JournalLine.JournalCreditLine.Amount.SetValue(dr.GetValue(dr.GetOrdinal("HoursCost")))
 
@@ -252,6 +263,7 @@ Public Class eFQBI_SendJournalEntry
 
             Loop
             dr.Close()
+            End Using
 
         Catch ex As Exception
             Exception = ex
@@ -316,10 +328,12 @@ Public Class eFQBI_SendJournalEntry
             Dim dr As IDataReader
             dr = eFAACT.GetData(DBName, SPName, args)
 
+            Using dr
             Do While dr.Read
                 TotalAmount = dr.GetDecimal(dr.GetOrdinal("HoursCost"))
             Loop
             dr.Close()
+            End Using
 
 
         Catch ex As Exception
@@ -342,10 +356,12 @@ Public Class eFQBI_SendJournalEntry
             Dim dr As IDataReader
             dr = eFAACT.GetData(DBName, "ef_payliabilityaccount_get", args)
 
+            Using dr
             Do While dr.Read
                 LiabilityAccountList = dr.GetString(dr.GetOrdinal("AccountListID"))
             Loop
             dr.Close()
+            End Using
 
 
         Catch ex As Exception
@@ -368,10 +384,12 @@ Public Class eFQBI_SendJournalEntry
             Dim dr As IDataReader
             dr = eFAACT.GetData(DBName, "ef_leaveliabilityaccount_get", args)
 
+            Using dr
             Do While dr.Read
                 LiabilityAccountList = dr.GetString(dr.GetOrdinal("AccountListID"))
             Loop
             dr.Close()
+            End Using
 
 
         Catch ex As Exception

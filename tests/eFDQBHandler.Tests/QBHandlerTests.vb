@@ -359,6 +359,24 @@ Public Class QBHandlerTests
     End Sub
 
     <Fact>
+    Public Sub JournalEntryReversalTakesARowWithoutATask()
+        Dim data As New DataSet
+        DataStandIn.Table(data, "ef_payliabilityaccount_get", "AccountListID", GetType(String)).Rows.Add(Lid(5))
+        DataStandIn.Table(data, "efs_JournalEntry_Reversal", "EmployeeName", GetType(String), "TotalHours", GetType(Decimal), "AccountListID", GetType(String),
+                          "BillableStatus", GetType(String), "TaskListID", GetType(String), "HoursCost", GetType(Decimal), "ClassListID", GetType(String)) _
+            .Rows.Add("Lee Chen", 4D, Lid(9), "NotBillable", "", 300D, "")
+        Using qb As New QBTestCompany(), service As New DataStandIn(data)
+            Dim reversal As New eFQBI_SendJournalEntry With {.JEType = "Reversal", .JEEnd = #11/30/2026#, .ReversalDate = #12/1/2026#}
+            reversal.subSendJournalEntry()
+
+            Assert.Null(reversal.Exception)
+            Dim credit = qb.Entries("JournalEntry").Single(Function(e) e.Element("TxnDate").Value = "2026-12-01").Element("JournalCreditLine")
+            Assert.Equal({Lid(9), "300.00"}, {credit.Element("AccountRef").Element("ListID").Value, credit.Element("Amount").Value})
+            Assert.Null(credit.Element("EntityRef"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PeriodImportHandsTheCompanyTransactionsAndReportsToTheDatabase()
         Dim data As New DataSet
         With DataStandIn.Table(data, "ef_accountdetail_get", "AccountName", GetType(String), "AccountListID", GetType(String), "CalcType", GetType(String), "CostCenterID", GetType(Integer)).Rows
