@@ -225,11 +225,12 @@ Public Class clsDateFormat
             End With
             ' If several rows come back, the last row wins. If none come back, the dates keep
             ' their earlier values.
-            Dim dr As IDataReader = eFAACT.GetData(DBName, "efs_GetEmployeeWorkDatePeriod", ps)
+            Using dr As IDataReader = eFAACT.GetData(DBName, "efs_GetEmployeeWorkDatePeriod", ps)
             While dr.Read
                 proStartDate = dr.GetDateTime(0)
                 proEndDate = dr.GetDateTime(1)
             End While
+            End Using
         Catch ex As Exception
             Exception = ex
         End Try
@@ -238,11 +239,12 @@ Public Class clsDateFormat
         Exception = Nothing
         Try
             Dim ps As New zalvilix.web.package.parms
-            Dim dr As IDataReader = eFAACT.GetData(DBName, "ef_session_mostrecent_get", ps)
+            Using dr As IDataReader = eFAACT.GetData(DBName, "ef_session_mostrecent_get", ps)
             While dr.Read
                 proStartDate = dr(dr.GetOrdinal("SessionStart"))
                 proEndDate = dr(dr.GetOrdinal("SessionEnd"))
             End While
+            End Using
         Catch ex As Exception
             Exception = ex
         End Try
@@ -257,11 +259,12 @@ Public Class clsDateFormat
             With ps
                 .Add(New zalvilix.web.package.parm("SupervisorListID", SqlDbType.NVarChar, proEmployeeListID))
             End With
-            Dim dr As IDataReader = eFAACT.GetData(DBName, "efs_GetDirectReportsMin_And_MaxWorkDates", ps)
+            Using dr As IDataReader = eFAACT.GetData(DBName, "efs_GetDirectReportsMin_And_MaxWorkDates", ps)
             While dr.Read
                 proStartDate = dr(dr.GetOrdinal("Min"))
                 proEndDate = dr(dr.GetOrdinal("Max"))
             End While
+            End Using
         Catch ex As Exception
             Exception = ex
         End Try
