@@ -50,9 +50,9 @@ Public Class clsInvoiceVoucher
         Dim retval As String = ""
         Dim i As Integer = Key.IndexOf("VoucherNbr=")
         Dim j As Integer
-        ' Voucher and invoice numbers are optional. Because the test is i > 0, a name at the very
-        ' start of Key counts as absent. 11 is the length of "VoucherNbr=".
-        If i > 0 Then
+        ' Voucher and invoice numbers are optional. Because the test is i >= 0, a name at the very
+        ' start of Key counts as present. 11 is the length of "VoucherNbr=".
+        If i >= 0 Then
             j = Key.IndexOf(";", i + 1)
             retval = Key.Substring(i + 11, j - (i + 11))
         End If
@@ -62,9 +62,9 @@ Public Class clsInvoiceVoucher
         Dim retval As String = ""
         Dim i As Integer = Key.IndexOf("InvoiceNbr=")
         Dim j As Integer
-        ' Same rule as VoucherNbr: the name must not start Key, and 11 is the length of
+        ' Same rule as VoucherNbr: the name may start Key, and 11 is the length of
         ' "InvoiceNbr=".
-        If i > 0 Then
+        If i >= 0 Then
             j = Key.IndexOf(";", i + 1)
             retval = Key.Substring(i + 11, j - (i + 11))
         End If
