@@ -1,5 +1,6 @@
 Imports System.Data.OleDb
 Imports System.Data
+Imports System.Globalization
 ''' <summary>
 ''' Runs the indirect-rate preparation procedure. Errors are stored in Exception, not thrown.
 ''' </summary>
@@ -15,10 +16,11 @@ Public Class clsPYICRptPrep
         Try
             Dim ps As New zalvilix.web.package.parms
             With ps
-                ' EndDate is sent as text, formatted by CStr with the current culture.
-                .Add(New zalvilix.web.package.parm("EndDate", SqlDbType.NVarChar, CStr(EndDate)))
+                ' EndDate is sent as text in a culture-independent ISO 8601 format.
+                .Add(New zalvilix.web.package.parm("EndDate", SqlDbType.NVarChar, EndDate.ToString("yyyy-MM-dd'T'HH:mm:ss", CultureInfo.InvariantCulture)))
             End With
-            Dim dr As IDataReader = eFAACT.GetData(DBName, "ef_indirectrates_calcprep", ps)
+            Using dr As IDataReader = eFAACT.GetData(DBName, "ef_indirectrates_calcprep", ps)
+            End Using
             ' LastDateRun is recorded only after the procedure call returns without an error.
             LastDateRun = EndDate
             frmReports.lblStatus.Text = ""
@@ -33,7 +35,8 @@ Public Class clsPYICRptPrep
         Try
             Dim ps As New zalvilix.web.package.parms
             ' Calls the same procedure with no parameters.
-            Dim dr As IDataReader = eFAACT.GetData(DBName, "ef_indirectrates_calcprep", ps)
+            Using dr As IDataReader = eFAACT.GetData(DBName, "ef_indirectrates_calcprep", ps)
+            End Using
             ' The end picker is set first because the start is computed from its value.
             frmReports.dtpEnd.Value = frmReports.MaxSessionStartEnd("End", Date.Now())
             frmReports.dtpStart.Value = frmReports.MaxSessionStartEnd("Start", frmReports.dtpEnd.Value)

@@ -108,7 +108,7 @@ Public Class ReportsTests
             P.Part(form, "btnRun").PerformClick()
 
             Assert.Equal({"ProcessPeriod", "ICPrep"}, QBTestCompany.CallsTo(service, "efs_GettblUserLog_ByProcessName").Select(Function(p) p("ProcessName")))
-            Assert.Equal(CStr(#11/30/2026#), QBTestCompany.CallsTo(service, "ef_indirectrates_calcprep").Single()("EndDate"))
+            Assert.Equal("2026-11-30T00:00:00", QBTestCompany.CallsTo(service, "ef_indirectrates_calcprep").Single()("EndDate"))
             Assert.Equal(#11/30/2026#, P.Part(form, "dtpEnd").Value)
             Assert.Contains("eF3200.rpt", P.Part(Application.OpenForms.OfType(Of eFDesktop.frmReport)().Single(), "crvReport").Text)
             P.Done()
