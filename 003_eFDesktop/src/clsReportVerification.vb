@@ -50,8 +50,8 @@ Public Class clsReportVerification
                     eFAACTReports.overheadsubcontractormaterials, eFAACTReports.overheadsubcontractormaterialseffort, eFAACTReports.revenuebreakdownbymonth, eFAACTReports.equipmentrentalbreakdownbyequipmentid, _
                     eFAACTReports.incurredcost, eFAACTReports.incurredcostspreadsheet, eFAACTReports.PostingDetails, eFAACTReports.PostingDetailssubreportklname, eFAACTReports.PostingSummary, _
                     eFAACTReports.CFExport, eFAACTReports.ContractLaborPosting, eFAACTReports.ContractAuthorization, eFAACTReports.SanctionedVendorAccountListing
-                    ' Every check below returns False when it throws. A database error is
-                    ' therefore reported the same way as missing data.
+                    ' Every check below returns False when it throws. A database error keeps
+                    ' its own exception rather than a missing-data message.
                     If fnExportedLists = False Then
                         ReportVerified = False
                         ErrorNumber = fnGetErrorDescription(1)
@@ -103,8 +103,9 @@ Public Class clsReportVerification
         Catch Ex As Exception
             Exception = Ex
         End Try
-        ' Despite its name, ErrorNumber holds message text. When it is non-empty it replaces any
-        ' exception a check recorded. When a check fails but the lookup returns "", the result is
+        ' Despite its name, ErrorNumber holds message text. When it is non-empty it becomes the
+        ' exception; a check that threw keeps its own exception, since no message is looked up
+        ' for it. When a check fails but the lookup returns "", the result is
         ' False while Exception may be Nothing.
         If ErrorNumber.Length > 0 Then
             Exception = New Exception(ErrorNumber)
@@ -383,6 +384,8 @@ Public Class clsReportVerification
         Dim prmEID As New OleDbParameter
         Dim dr As OleDbDataReader = Nothing
         fnGetErrorDescription = ""
+        ' A check that threw keeps its own exception, so no message is returned for it.
+        If Exception IsNot Nothing Then Return fnGetErrorDescription
         Try
             Cmd = Cn.CreateCommand()
             With prmEID
