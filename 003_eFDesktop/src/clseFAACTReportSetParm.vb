@@ -93,6 +93,7 @@ Public Class clseFAACTReportSetParm
                 .Add(New zalvilix.web.package.parm("FormatID", SqlDbType.Variant, proFormatID))
             End With
             Dim dr As IDataReader = eFAACT.GetData(DBName, "efs_UPDtblReportSetRptParmValues", ps)
+            If dr IsNot Nothing Then dr.Dispose()
             ' The dirty flags are cleared only when GetData returns without throwing. After a
             ' failure they stay set, and the error is in Exception.
             proValueisdirty = False
