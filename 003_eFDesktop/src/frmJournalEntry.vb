@@ -80,6 +80,7 @@ Public Class frmJournalEntry
         Do While rdr.Read()
             PPStartDate = rdr.GetDateTime(rdr.GetOrdinal("PPS")).Date
         Loop
+        rdr.Close()
         Return PPStartDate
     End Function
 
@@ -93,6 +94,7 @@ Public Class frmJournalEntry
         Do While rdr.Read()
             PPEndDate = rdr.GetDateTime(rdr.GetOrdinal("PPE")).Date
         Loop
+        rdr.Close()
         Return PPEndDate
     End Function
 
@@ -106,6 +108,7 @@ Public Class frmJournalEntry
         Do While rdr.Read()
             MonthEndDate = rdr.GetDateTime(rdr.GetOrdinal("EOM")).Date
         Loop
+        rdr.Close()
         Return MonthEndDate
     End Function
 
@@ -163,7 +166,7 @@ Public Class frmJournalEntry
         If Not cboPayPeriodEnd.SelectedValue Is Nothing Then
             ' Lifts the limit first because setting Value above MaxDate throws; it is narrowed to
             ' PPE again below.
-            dtLaborAccrual.MaxDate = Now()
+            dtLaborAccrual.MaxDate = DateTimePicker.MaximumDateTime
             Dim PPE As Date = CDate(cboPayPeriodEnd.SelectedValue)
             Dim PPS As Date = GetPPStartDate(PPE)
             Dim eom As Date = GetMonthEndDate(PPS)

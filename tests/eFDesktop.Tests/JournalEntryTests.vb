@@ -92,6 +92,23 @@ Public Class JournalEntryTests
         End Using
     End Sub
 
+    ''' <summary>A pay period ending after today can be chosen: the accrual date is its end.</summary>
+    <Fact>
+    Public Sub APayPeriodEndingAfterTodayCanBeChosen()
+        Dim periodEnd = Today.AddDays(14)
+        Dim data = PeriodData(#11/16/2026#)
+        data.Tables("ef_payperiodendlist_get").Rows.Add(periodEnd)
+        data.Tables("ef_monthend_get").Rows(0)("EOM") = periodEnd
+        Using service As New DataStandIn(data), dialogs As New Dialogs(), form = ShowScreen("frmJournalEntry")
+            Ctl(Of ComboBox)(form, "cboPayPeriodEnd").SelectedValue = periodEnd
+            Application.DoEvents()
+
+            Assert.Empty(dialogs.Shown)
+            Assert.Equal(periodEnd, Ctl(Of DateTimePicker)(form, "dtLaborAccrual").Value)
+            Assert.Equal(periodEnd.AddDays(1), Ctl(Of DateTimePicker)(form, "dtReversalDate").Value)
+        End Using
+    End Sub
+
     ''' <summary>Leave Accrual posts the leave of the chosen pay period end against the leave liability account.</summary>
     <Fact>
     Public Sub LeaveAccrualPostsAgainstTheLeaveLiability()
