@@ -166,6 +166,7 @@ Public Class frmLists
             End With
             Dim dr As IDataReader
             dr = eFAACT.GetData(DBName, "ef_companysettings_upd", parms)
+            dr.Close()
         Catch ex As Exception
             Exception = ex
             SubErrHandler(Exception.Message, 0, Exception.Source, "", MessageBoxIcon.Warning, True, True)
