@@ -122,6 +122,7 @@ Public Class frmLogin
             .Add(New zalvilix.web.package.parm("ePassword", SqlDbType.NVarChar, userpswd.Text))
         End With
         i = eFAACT.GetData(DBName, "ef_user_mobileandemail_get", p)
+        Try
         Do While i.Read
             EmployeeListID = i.GetString(i.GetOrdinal("EmployeeListID"))
             ' Mobile fields are optional: a missing column or null value leaves them empty. The
@@ -134,7 +135,9 @@ Public Class frmLogin
             passed = True
             msgbox.Text = ""
         Loop
-        i.Close()
+        Finally
+            i.Close()
+        End Try
 
         If passed <> True Then
             msgbox.Text = "Invalid username or password, please try again." : userpswd.Text = Nothing
