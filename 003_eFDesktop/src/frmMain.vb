@@ -87,8 +87,9 @@ Public Class frmMain
     Private Sub btnReports_Click(sender As Object, e As EventArgs) Handles btnReports.Click
         Me.Cursor = Cursors.WaitCursor
         Me.Text = "eFAACT DESKTOP"
-        ' Clears the earlier driver prompt, so it shows again only if the driver is still missing.
+        ' Clears the earlier driver and Crystal Reports prompts, so each shows again only if its component is still missing.
         MsgLink.Visible = False
+        MsgLink2.Visible = False
         ' When HostProviderID is 1015, the driver and Crystal Reports checks are skipped and the
         ' reports form opens at once.
         If HostProviderID = 1015 Then
