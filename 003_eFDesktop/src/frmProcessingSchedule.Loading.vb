@@ -94,6 +94,7 @@ Partial Public Class frmProcessingSchedule
             End With
             ' The reader is not read; the call is made only for the insert it performs.
             Dim r As IDataReader = eFAACT.GetData("eFAACT", "ef_userlog_ins", p)
+            r.Close()
         Catch ex As Exception
             SubErrHandler(ex.Message, 0, ex.Source, ex.StackTrace, MessageBoxIcon.Error, False, True)
         End Try
@@ -110,6 +111,7 @@ Partial Public Class frmProcessingSchedule
                 .Add(New parm("ComputerName", SqlDbType.NVarChar, My.Computer.Name))
             End With
             Dim r As IDataReader = eFAACT.GetData("eFAACT", "ef_userlog_del", p)
+            r.Close()
         Catch ex As Exception
             SubErrHandler(ex.Message, 0, ex.Source, ex.StackTrace, MessageBoxIcon.Error, False, True)
         End Try
@@ -130,6 +132,7 @@ Partial Public Class frmProcessingSchedule
             While r.Read
                 active = True
             End While
+            r.Close()
         Catch ex As Exception
             SubErrHandler(ex.Message, 0, ex.Source, ex.StackTrace, MessageBoxIcon.Error, False, True)
         End Try
@@ -177,6 +180,7 @@ Partial Public Class frmProcessingSchedule
                 fystring = r.GetString(r.GetOrdinal("FYS"))
                 fyestring = r.GetString(r.GetOrdinal("FYE"))
             End While
+            r.Close()
             lblFY.Text = "Fiscal Year " & fystring & " - " & fyestring
             SetStepButtons()
 
