@@ -23,8 +23,8 @@ Partial Public Class frmProcessingSchedule
 
             Dim dtResults As New System.Data.DataTable
             dtResults.Load(r)
-            ' On an empty result the grid keeps its previous source and columns, and the loop
-            ' below runs over those old rows.
+            ' On an empty result the grid is bound to the empty table, so no rows from an
+            ' earlier range remain.
             If dtResults.Rows.Count > 0 Then
                 ' The temp columns are dropped before rebinding so that calling this again does
                 ' not add a second pair.
@@ -60,6 +60,8 @@ Partial Public Class frmProcessingSchedule
                 ' those from 6 on by one more. A bound column first at index 10 therefore ends up
                 ' at 12.
                 Me.grdContracts.Columns.Insert(6, mDGTempFPAmount)
+            Else
+                Me.grdContracts.DataSource = dtResults
             End If
             Me.grdContracts.Columns(3).ToolTipText = "Contracts listed are scheduled, have activity or fixed price."
             Me.LblStatusContract.Text = ""
@@ -110,12 +112,13 @@ Partial Public Class frmProcessingSchedule
         Try
             Dim ap As New parms
 
-            Dim r As IDataReader = eFAACT.GetData(DBName, "ef_processingschedule_eom_get", ap)
-            ' Any returned row counts as existing; the rest of the result is not read.
-            While r.Read
-                EOMExists = True
-                Exit While
-            End While
+            Using r As IDataReader = eFAACT.GetData(DBName, "ef_processingschedule_eom_get", ap)
+                ' Any returned row counts as existing; the rest of the result is not read.
+                While r.Read
+                    EOMExists = True
+                    Exit While
+                End While
+            End Using
 
         Catch ex As Exception
             SubErrHandler(ex.Message, 0, ex.Source, ex.StackTrace, MessageBoxIcon.Error, False, True)
@@ -127,6 +130,7 @@ Partial Public Class frmProcessingSchedule
         Try
             Dim ap As New parms
             Dim r As IDataReader = eFAACT.GetData(DBName, "efs_BuildProcessingSchedule_IncludeEOM", ap)
+            r.Close()
             ' The grid is reloaded after the schedule change so the new periods appear.
             FillGrid()
             lblStatus.Text = "Your processing schedule now includes End of Month."
@@ -141,12 +145,13 @@ Partial Public Class frmProcessingSchedule
         Try
             Dim ap As New parms
 
-            Dim r As IDataReader = eFAACT.GetData(DBName, "ef_processingschedule_eow_get", ap)
-            ' Any returned row counts as existing; the rest of the result is not read.
-            While r.Read
-                EOWExists = True
-                Exit While
-            End While
+            Using r As IDataReader = eFAACT.GetData(DBName, "ef_processingschedule_eow_get", ap)
+                ' Any returned row counts as existing; the rest of the result is not read.
+                While r.Read
+                    EOWExists = True
+                    Exit While
+                End While
+            End Using
 
         Catch ex As Exception
             SubErrHandler(ex.Message, 0, ex.Source, ex.StackTrace, MessageBoxIcon.Error, False, True)
@@ -170,6 +175,7 @@ Partial Public Class frmProcessingSchedule
         Try
             Dim ap As New parms
             Dim r As IDataReader = eFAACT.GetData(DBName, "efs_BuildProcessingSchedule_IncludeEOW", ap)
+            r.Close()
             ' The grid is reloaded after the schedule change so the new periods appear.
             FillGrid()
             lblStatus.Text = "Your processing schedule now includes End of Week."
@@ -243,14 +249,19 @@ Partial Public Class frmProcessingSchedule
                     ' one, it has already set the status label and shown the error itself.
                     If strStareport Is Nothing Then
                         ni.Text = "Action completed for the selected period(s)."
-                        If Step3InProgress() Then
+                        If Not Step3InProgress() Then
                             ni.Visible = True
                             ni.Icon = System.Drawing.SystemIcons.Exclamation
+                            AddHandler DirectCast(ni, NotifyIcon).BalloonTipClosed, Sub(s As Object, ev As EventArgs) ni.Dispose()
+                            AddHandler DirectCast(ni, NotifyIcon).BalloonTipClicked, Sub(s As Object, ev As EventArgs) ni.Dispose()
                             ni.ShowBalloonTip(30000, "Period Processing Job Completed", ni.Text, ToolTipIcon.Info)
                         End If
                         lblStatus.Text = ni.Text
                         lblsuggestedaction.Visible = False
                     End If
+                End If
+                If Not ni.Visible Then
+                    ni.Dispose()
                 End If
 
             End If
@@ -265,13 +276,14 @@ Partial Public Class frmProcessingSchedule
             Dim ap As New parms
             ' This reads the "eFAACT" database by name, not DBName. Only the first row is checked,
             ' and the timer must equal 1.
-            Dim r As IDataReader = eFAACT.GetData("eFAACT", "ef_jobtimer_get", ap)
-            While r.Read
-                If r.GetValue(r.GetOrdinal("timer")) = 1 Then
-                    Step3InProgress = True
-                End If
-                Exit While
-            End While
+            Using r As IDataReader = eFAACT.GetData("eFAACT", "ef_jobtimer_get", ap)
+                While r.Read
+                    If r.GetValue(r.GetOrdinal("timer")) = 1 Then
+                        Step3InProgress = True
+                    End If
+                    Exit While
+                End While
+            End Using
         Catch ex As Exception
             SubErrHandler(ex.Message, 0, ex.Source, ex.StackTrace, MessageBoxIcon.Error, False, True)
         End Try
@@ -283,13 +295,14 @@ Partial Public Class frmProcessingSchedule
             Dim ap As New parms
             ' Only the first message row is used. Its MsgText goes to the error dialog and
             ' MsgAction to the returned text.
-            Dim r As IDataReader = eFAACT.GetData("eFAACT", "ef_efmessage_step3_get", ap)
-            While r.Read
-                Step3Error = CStr(r.GetValue(r.GetOrdinal("MsgAction")) + " error message also available in eFAACT Checkup under type PERIOD.")
-                lblStatus.Text = Step3Error
-                SubErrHandler("Period Processing Step 3 cancelled.  ", 0, "", r.GetValue(r.GetOrdinal("MsgText")), MessageBoxIcon.Error, True, True)
-                Exit While
-            End While
+            Using r As IDataReader = eFAACT.GetData("eFAACT", "ef_efmessage_step3_get", ap)
+                While r.Read
+                    Step3Error = CStr(r.GetValue(r.GetOrdinal("MsgAction")) + " error message also available in eFAACT Checkup under type PERIOD.")
+                    lblStatus.Text = Step3Error
+                    SubErrHandler("Period Processing Step 3 cancelled.  ", 0, "", r.GetValue(r.GetOrdinal("MsgText")), MessageBoxIcon.Error, True, True)
+                    Exit While
+                End While
+            End Using
         Catch ex As Exception
             SubErrHandler(ex.Message, 0, ex.Source, ex.StackTrace, MessageBoxIcon.Error, False, True)
         End Try

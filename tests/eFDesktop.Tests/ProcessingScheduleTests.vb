@@ -216,6 +216,26 @@ Public Class ProcessingScheduleTests
         End Using
     End Sub
 
+    ''' <summary>A period with no contracts shows none, not the contracts of the period shown before.</summary>
+    <Fact>
+    Public Sub APeriodWithNoContractsShowsNoContracts()
+        Dim data = Sample()
+        Dim contracts = data.Tables("ef_invoiceschedule_get")
+        contracts.Columns.Add("StartDate", GetType(String))
+        For Each row As DataRow In contracts.Rows
+            row("StartDate") = CStr(#12/1/2026#)
+        Next
+        Using service As New DataStandIn(data)
+            Dim form = Open("frmProcessingSchedule")
+            Assert.Equal(2, Part(form, "grdContracts").RowCount)
+            GetType(DataGridView).GetMethod("OnCellMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Part(form, "grdProcessingSchedule"), {New DataGridViewCellMouseEventArgs(2, 1, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))})
+
+            Assert.Equal(CStr(#11/16/2026#), QBTestCompany.CallsTo(service, "ef_invoiceschedule_get").Last()("StartDate"))
+            Assert.Equal(0, Part(form, "grdContracts").RowCount)
+            Done()
+        End Using
+    End Sub
+
     ''' <summary>The sample data with the QuickBooks company's profit and loss accounts (revenue, rent) among the account details the period import reads.</summary>
     Private Shared Function SampleWithAccounts() As DataSet
         Dim data = Sample()
