@@ -6,13 +6,13 @@ Partial Public Class frmProcessingSchedule
     Inherits System.Windows.Forms.Form
 
     Private Function SelectedPeriodsLowestStepCompleted() As Integer
-        Dim result As Integer = 0
+        Dim result As Integer = Integer.MaxValue
 
         For Each row As DataGridViewRow In grdProcessingSchedule.Rows
             If grdProcessingSchedule.Rows(row.Index).Cells(0).Value = True Then
                 ' A checked period whose status contains NOT returns 0 at once. Because it is
                 ' tested first, it wins over any other word in the same status. Otherwise each
-                ' later matching row overwrites the result, so only a NOT status stops the scan.
+                ' matching row can only lower the result, so only a NOT status stops the scan.
                 If UCase(grdProcessingSchedule.Rows(row.Index).Cells(4).Value) Like "*NOT*" Then
                     result = 0 ' no reconciling items
                     Exit For
@@ -20,18 +20,19 @@ Partial Public Class frmProcessingSchedule
                      UCase(grdProcessingSchedule.Rows(row.Index).Cells(4).Value) Like "*BUILDING*" Or _
                      UCase(grdProcessingSchedule.Rows(row.Index).Cells(4).Value) Like "*HISTORY*" Or _
                      UCase(grdProcessingSchedule.Rows(row.Index).Cells(4).Value) Like "*TIME*" Then
-                    result = 1 ' Import/Review/Reconcile indirect and direct labor
+                    result = Math.Min(result, 1) ' Import/Review/Reconcile indirect and direct labor
                 ElseIf UCase(grdProcessingSchedule.Rows(row.Index).Cells(4).Value) Like "*COMMIT*" Then
-                    result = 2 ' Commit approved time, labor and indirect entries
+                    result = Math.Min(result, 2) ' Commit approved time, labor and indirect entries
                 ElseIf UCase(grdProcessingSchedule.Rows(row.Index).Cells(4).Value) Like "PROCESSED*" Or _
                     UCase(grdProcessingSchedule.Rows(row.Index).Cells(4).Value) Like "*RESYNC*" Then
-                    result = 3 ' Completely processed
+                    result = Math.Min(result, 3) ' Completely processed
                 End If
             ElseIf UCase(grdProcessingSchedule.Rows(row.Index).Cells(4).Value) Like "*COMMIT*" Then
-                result = 2 ' Commit approved time, labor and indirect entries
+                result = Math.Min(result, 2) ' Commit approved time, labor and indirect entries
             End If
         Next
 
+        If result = Integer.MaxValue Then result = 0
         Return result
 
     End Function
@@ -234,7 +235,7 @@ Partial Public Class frmProcessingSchedule
                     If IsDBNull(row.Cells(12).Value) Then
                         row.Cells(12).Value = False
                     End If
-                    If row.Cells(6).Value <> row.Cells(12).Value Or row.Cells(11).Value <> row.Cells(0).Value Then
+                    If IsDBNull(row.Cells(6).Value) OrElse row.Cells(6).Value <> row.Cells(12).Value Or row.Cells(11).Value <> row.Cells(0).Value Then
                         Dim amt As decimal
                         ' An amount of -1 marks a contract with no fixed price amount. Later tests
                         ' rely on it: amt > 0 and amt > -1.
@@ -299,7 +300,7 @@ Partial Public Class frmProcessingSchedule
     Private Sub grdContracts_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles grdContracts.CellClick
         ' Clicking any editable cell highlights the apply button as a cue that changes are
         ' pending. The colour is not reset here.
-        If grdContracts.CurrentCell.ReadOnly = False Then
+        If grdContracts.CurrentCell IsNot Nothing AndAlso grdContracts.CurrentCell.ReadOnly = False Then
             btnApplyContractChanges.BackColor = Color.ForestGreen
             btnApplyContractChanges.ForeColor = Color.AntiqueWhite
             LblStatusContract.Text = "Click APPLY CHANGES to  save changes for selected period ."

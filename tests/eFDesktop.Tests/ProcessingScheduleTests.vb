@@ -89,6 +89,19 @@ Public Class ProcessingScheduleTests
         End Using
     End Sub
 
+    ''' <summary>The steps follow the least processed of the checked periods, not the last one checked.</summary>
+    <Fact>
+    Public Sub Step3StaysOffWhileACheckedPeriodIsOnlyImported()
+        Using service As New DataStandIn(Sample())
+            Dim form = Open("frmProcessingSchedule")
+            Check(form, 1)
+            Check(form, 2)
+            Assert.True(Part(form, "btn2_TxnDetails").Enabled)
+            Assert.False(Part(form, "btn3_Commit").Enabled)
+            Done()
+        End Using
+    End Sub
+
     <Fact>
     Public Sub Step3QueuesTheCommitJob()
         Using service As New DataStandIn(Sample())
