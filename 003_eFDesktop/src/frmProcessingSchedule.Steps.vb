@@ -12,6 +12,9 @@ Imports zalvilix.web.convert
 Partial Public Class frmProcessingSchedule
     Inherits System.Windows.Forms.Form
 
+    Private QBImportRunning As Boolean
+    Private JobNotifyIcon As NotifyIcon
+
 
     Private Sub btn1_QBTxns_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btn1_QBTxns.Click
         '---------------------------------------------------------------------------------------------------------------------------
@@ -20,6 +23,8 @@ Partial Public Class frmProcessingSchedule
         '---------------------------------------------------------------------------------------------------------------------------
 
         Dim Answer As MsgBoxResult = vbYes
+        If QBImportRunning Then Exit Sub
+        QBImportRunning = True
         Try
 
             ' The QuickBooks lists are synced at most once per form instance. Later imports skip
@@ -111,8 +116,12 @@ Partial Public Class frmProcessingSchedule
             End If
 
         Catch ex As Exception
+            EnableForm()
+            Cursor = Cursors.Default
             Exception = ex
             SubErrHandler(Exception.Message, 0, Exception.Source, "", MessageBoxIcon.Exclamation, True, True)
+        Finally
+            QBImportRunning = False
         End Try
 
     End Sub
@@ -143,8 +152,8 @@ Partial Public Class frmProcessingSchedule
         Catch ex As Exception
             Exception = ex
             SubErrHandler(Exception.Message, 0, Exception.Source, "", MessageBoxIcon.Exclamation, True, True)
-            ' On error this returns what was found so far, so the reimport prompt can be skipped.
-            Return AlreadyProcessed
+            ' On error the selection counts as already imported, so the reimport prompt is shown.
+            Return True
         End Try
 
     End Function
@@ -201,6 +210,8 @@ Partial Public Class frmProcessingSchedule
             FillGrid()
             EnableForm()
         Catch ex As Exception
+            EnableForm()
+            Cursor = Cursors.Default
             Exception = ex
             SubErrHandler(Exception.Message, 0, Exception.Source, "", MessageBoxIcon.Exclamation, True, True)
 
@@ -221,6 +232,7 @@ Partial Public Class frmProcessingSchedule
                 lblStatus.Text = "Resync QuickBooks GL Accounts in progress..."
 
                 SyncGLOnly = True
+                Dim FullFYResync As Boolean = chkSyncIndirectsFullFY.Checked
 
                 PrepStepOne(SyncGLOnly)
 
@@ -231,8 +243,8 @@ Partial Public Class frmProcessingSchedule
                     For Each Row As DataGridViewRow In grdProcessingSchedule.Rows
 
                         ' PrepStepOne unchecks chkSyncIndirectsFullFY when it finishes without an
-                        ' exception, so only checked rows are marked when this branch runs.
-                        If Row.Cells(0).Value = True Or (SyncGLOnly And chkSyncIndirectsFullFY.Checked) And grdProcessingSchedule.Rows(Row.Index).Cells(4).Value <> "Not Processed" Then
+                        ' exception, so its state from before the call decides which rows are marked.
+                        If Row.Cells(0).Value = True Or (SyncGLOnly And FullFYResync) And grdProcessingSchedule.Rows(Row.Index).Cells(4).Value <> "Not Processed" Then
                             Dim PreviousStatus As String
                             PreviousStatus = grdProcessingSchedule.Rows(Row.Index).Cells(4).Value
 
@@ -267,6 +279,8 @@ Partial Public Class frmProcessingSchedule
             End If
 
         Catch ex As Exception
+            EnableForm()
+            Cursor = Cursors.Default
             Exception = ex
             SubErrHandler(Exception.Message, 0, Exception.Source, "", MessageBoxIcon.Exclamation, True, True)
         End Try
@@ -394,7 +408,9 @@ Partial Public Class frmProcessingSchedule
             ' The job goes to the "eFAACTSystem" database, not the company database in DBName.
             dr = eFAACT.GetData("eFAACTSystem", "ef_JobQueue_INS", parms)
 
+            If JobNotifyIcon IsNot Nothing Then JobNotifyIcon.Dispose()
             Dim MSG As New NotifyIcon
+            JobNotifyIcon = MSG
             MSG.Visible = True
             MSG.Icon = SystemIcons.Exclamation
             MSG.Text = "Processing notifications sent via eF Desktop and email"
@@ -580,6 +596,13 @@ Partial Public Class frmProcessingSchedule
 
     End Sub
 
+    Private Sub frmProcessingSchedule_JobIconClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        If JobNotifyIcon IsNot Nothing Then
+            JobNotifyIcon.Dispose()
+            JobNotifyIcon = Nothing
+        End If
+    End Sub
+
     ''' <summary>
     ''' The click flips the stored setting: the inverse of column 2 is saved, and the preferences
     ''' are then reloaded so the grid shows the database value.
@@ -587,6 +610,7 @@ Partial Public Class frmProcessingSchedule
     Private Sub grdProcessingPreferences_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles grdProcessingPreferences.CellClick
         'Used to enable / disable processing features
         Dim SettingValue_ As Boolean
+        If e.RowIndex < 0 OrElse grdProcessingPreferences.CurrentRow Is Nothing Then Exit Sub
         If grdProcessingPreferences.CurrentRow.Cells(2).Value = True Then
             SettingValue_ = False
         Else
@@ -615,7 +639,7 @@ Partial Public Class frmProcessingSchedule
 
 
         ' Column 6 cannot be edited here, so clicking it points the user to the page where it can.
-        If grdContracts.CurrentCell.ColumnIndex = 6 Then
+        If grdContracts.CurrentCell IsNot Nothing AndAlso grdContracts.CurrentCell.ColumnIndex = 6 Then
             LblStatusContract.Text = "Enter period specific fixed price amounts on the eFAACT Central Fixed Price page."
         Else
             LblStatusContract.Text = ""

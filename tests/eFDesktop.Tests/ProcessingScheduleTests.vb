@@ -126,8 +126,8 @@ Public Class ProcessingScheduleTests
             Part(form, "btn4_ReSyncFY").PerformClick()
 
             Assert.Equal("QuickBooks GL Accounts Resync - COMPLETE", Part(form, "lblStatus").Text)
-            ' The period not yet processed is left out; nothing was checked, so none is marked complete.
-            Assert.Equal({"GL Account Resync QB Import Complete", "GL Account Resync Processed"}, Statuses(service))
+            ' The period not yet processed is left out; the others are marked complete though none was checked.
+            Assert.Equal({"GL Account Resync QB Import Complete", "GL Account Resync Processed", "GL Resync Complete QB Import Complete", "GL Resync Complete Processed"}, Statuses(service))
             Assert.Equal({CStr(#11/16/2026#), CStr(#11/1/2026#)}, QBTestCompany.CallsTo(service, "ef_qbi_GLsync_accountsummary").Select(Function(p) p("SessionStart")))
             Assert.Single(QBTestCompany.CallsTo(service, "efs_RebuildASessiontblCalcHist"))
             Assert.False(Part(form, "chkSyncIndirectsFullFY").Checked)
@@ -245,6 +245,21 @@ Public Class ProcessingScheduleTests
 
             Assert.Equal(CStr(#11/16/2026#), QBTestCompany.CallsTo(service, "ef_invoiceschedule_get").Last()("StartDate"))
             Assert.Equal(0, Part(form, "grdContracts").RowCount)
+            Done()
+        End Using
+    End Sub
+
+    ''' <summary>A click on the preferences' column header changes no setting.</summary>
+    <Fact>
+    Public Sub ClickingThePreferencesHeaderChangesNoSetting()
+        Using service As New DataStandIn(Sample())
+            Dim form = Open("frmProcessingSchedule")
+            Dim preferences As DataGridView = Part(form, "grdProcessingPreferences")
+            preferences.CurrentCell = preferences.Rows(1).Cells(2)
+            ' A header click raises CellClick with row -1 (the Mono grid raises none, so the handler is called as it would be).
+            form.GetType().GetMethod("grdProcessingPreferences_CellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, {preferences, New DataGridViewCellEventArgs(2, -1)})
+
+            Assert.Empty(QBTestCompany.CallsTo(service, "ef_companysettings_upd"))
             Done()
         End Using
     End Sub
