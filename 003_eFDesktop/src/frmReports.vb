@@ -153,7 +153,7 @@ Public Class frmReports
     ''' </summary>
     Public Sub btnRptGrp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnRptGrp.Click
         Exception = Nothing
-        Dim blnInvVchrLoaded As Boolean
+        Static blnInvVchrLoaded As Boolean
         Try
             Me.gbReports.Text = sender.ToString
             Dim itm As ToolStripItem
@@ -498,9 +498,9 @@ Public Class frmReports
                 'first check to see if we need to run IC procs to create dataset based on reporting period
                 If ICSByEndDay = False Then
                     ' Moves the day to the month's last day. For example, any day in February of a
-                    ' leap year becomes the 29th. The string is built month first, so parsing
-                    ' depends on a month-first culture.
-                    dtpEnd.Value = DateTime.Parse(dtpEnd.Value.Month & "/" & DateTime.DaysInMonth(dtpEnd.Value.Year, dtpEnd.Value.Month) & "/" & dtpEnd.Value.Year)
+                    ' leap year becomes the 29th. The date is built from its parts, so the
+                    ' workstation's date culture does not affect it.
+                    dtpEnd.Value = New DateTime(dtpEnd.Value.Year, dtpEnd.Value.Month, DateTime.DaysInMonth(dtpEnd.Value.Year, dtpEnd.Value.Month))
                 End If
                 Dim od As Date = MaxSessionStartEnd("End", dtpEnd.Value).Date
                 ' Prep runs only when cleanup is pending and the picked end differs from
@@ -740,6 +740,7 @@ Public Class frmReports
                         ' the leaf branch through recursion.
                         Case Is > 0
                             If Me.CheckingChildren = False Then
+                                Me.CheckingChildren = True
                                 Call CheckChildren(e.Node, e.Node.Checked)
                                 Me.CheckingChildren = False
                             End If
@@ -757,6 +758,7 @@ Public Class frmReports
                         SelectedContract = e.Node.Text
                     Case Is > 0
                         If Me.CheckingChildren = False Then
+                            Me.CheckingChildren = True
                             Call CheckChildren(e.Node, e.Node.Checked)
                             Me.CheckingChildren = False
                         End If

@@ -100,6 +100,21 @@ Public Class ReportsTests
     End Sub
 
     <Fact>
+    Public Sub ChoosingInvoicesAndVouchersAgainKeepsOneTree()
+        Using service As New DataStandIn(P.Sample())
+            Dim form = P.Open("frmReports")
+            Group(form, "Invoices and Vouchers")
+            Group(form, "Accounting")
+            Group(form, "Invoices and Vouchers")
+
+            Dim tree As TreeView = P.Part(form, "trvInvVchr")
+            Assert.Equal({"InvoicesRoot", "VouchersRoot"}, tree.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Name))
+            Assert.Single(QBTestCompany.CallsTo(service, "efsGetInvoicedPeriods"))
+            P.Done()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub IndirectCostReportsFirstPrepareThePeriod()
         Using service As New DataStandIn(P.Sample())
             Dim form = P.Open("frmReports")
