@@ -182,10 +182,11 @@ Public Class frmSendHours
         Dim sqlParms As New parms
         Dim rdr = eFAACT.GetData(DBName, SPString, sqlParms)
         Dim rCnt As Integer = 0
-        Dim workDate As Date
+        Dim workDate As Date = Date.Today
         While rdr.Read
             workDate = rdr.GetDateTime(rdr.GetOrdinal("WorkDate")).Date
         End While
+        rdr.Close()
         Return workDate
     End Function
 
@@ -238,6 +239,7 @@ Public Class frmSendHours
                 End If
                 i = i + 1
             End While
+            DR.Close()
             If i = 0 Then
                 UserListLabel.Text = "No hours to send."
                 btnSendHours.Enabled = False
@@ -300,6 +302,7 @@ Public Class frmSendHours
                 End If
                 i = i + 1
             End While
+            DR.Close()
             If i = 0 Then
                 SubConListLabel.Text = "No hours ready for vendor bill."
                 btnSendConHours.Enabled = False
@@ -341,6 +344,7 @@ Public Class frmSendHours
                 tvEmployeeswithHours.Nodes.Add(DR.GetString(DR.GetOrdinal("EmployeeListID")), DR.GetString(DR.GetOrdinal("EmployeeName")), 1, 1)
                 i = i + 1
             End While
+            DR.Close()
 
             btnSendHours.Enabled = True
             btnSendHours.BackColor = Color.FromArgb(32, 65, 123)
@@ -366,7 +370,11 @@ Public Class frmSendHours
         Else
             lblStatus.Text = ""
         End If
-        SubLoadTree()
+        If chkSelectCC.Checked Then
+            SubLoadTreeForCostCenter()
+        Else
+            SubLoadTree()
+        End If
         SubLoadTreeforCon()
     End Sub
 
@@ -376,7 +384,11 @@ Public Class frmSendHours
         Else
             lblStatus.Text = ""
         End If
-        SubLoadTree()
+        If chkSelectCC.Checked Then
+            SubLoadTreeForCostCenter()
+        Else
+            SubLoadTree()
+        End If
         SubLoadTreeforCon()
     End Sub
     Private Sub btnCheckAllUsers_Click(sender As Object, e As EventArgs)
@@ -489,8 +501,9 @@ Public Class frmSendHours
             SubLoadTreeforCon()
 
         Catch ex As Exception
-            ' The error is only stored here, not shown; btnSendHours_Click rethrows it and reports
-            ' it.
+            ' An error already reported by SubSendHourstoQB is only stored here; any other is
+            ' reported here. btnSendHours_Click rethrows it without reporting it again.
+            If ex IsNot Exception Then SubErrHandler(ex.Message, 0, ex.Source, "", MessageBoxIcon.Exclamation, True, True)
             Exception = ex
             PBar.Visible = False
         End Try
@@ -516,6 +529,7 @@ Public Class frmSendHours
                     Exit While
                 End If
             End While
+            DR.Close()
         Catch ex As Exception
             Exception = ex
             SubErrHandler(Exception.Message, 0, Exception.Source, "", MessageBoxIcon.Exclamation, True, True)
@@ -649,8 +663,8 @@ Public Class frmSendHours
             SubLoadTreeforCon()
 
         Catch ex As Exception
+            If ex IsNot Exception Then SubErrHandler(ex.Message, 0, ex.Source, "", MessageBoxIcon.Exclamation, True, True)
             Exception = ex
-            SubErrHandler(Exception.Message, 0, Exception.Source, "", MessageBoxIcon.Exclamation, True, True)
         End Try
     End Sub
 
@@ -789,6 +803,7 @@ Public Class frmSendHours
             ' Clearing the TimeTrack messages before each run means the checkup shows only this
             ' run's messages. The reader is not read.
             Dim rdr As IDataReader = eFAACT.GetData(DBName, "ef_efmessage_bytype_del", sqlParms)
+            rdr.Close()
 
         Catch ex As Exception
             Exception = ex
@@ -879,8 +894,8 @@ Public Class frmSendHours
                 QBSendHours.DeletedQBTime = False
             End If
             SubProcessTree()
-            ' SubProcessTree only stores its error, so it is raised and reported here. The reload
-            ' and warning check below run only after a run with no error.
+            ' SubProcessTree has already reported its error, so it is raised here only to skip the
+            ' reload and warning check below, which run only after a run with no error.
             If Exception IsNot Nothing Then
                 Throw Exception
             End If
@@ -891,8 +906,8 @@ Public Class frmSendHours
                 eFCheckup.Visible = True
             End If
         Catch ex As Exception
+            If ex IsNot Exception Then SubErrHandler(ex.Message, 0, ex.Source, "", MessageBoxIcon.Exclamation, True, True)
             Exception = ex
-            SubErrHandler(Exception.Message, 0, Exception.Source, "", MessageBoxIcon.Exclamation, True, True)
         End Try
     End Sub
 
@@ -915,8 +930,9 @@ Public Class frmSendHours
             End If
             Me.Cursor = Cursors.Default
         Catch ex As Exception
+            Me.Cursor = Cursors.Default
+            If ex IsNot Exception Then SubErrHandler(ex.Message, 0, ex.Source, "", MessageBoxIcon.Exclamation, True, True)
             Exception = ex
-            SubErrHandler(Exception.Message, 0, Exception.Source, "", MessageBoxIcon.Exclamation, True, True)
         End Try
     End Sub
 
@@ -934,6 +950,7 @@ Public Class frmSendHours
             sqlParms.Add(New parm("SettingValue", SqlDbType.Bit, b))
 
             Dim rdr As IDataReader = eFAACT.GetData(DBName, "ef_companysettings_upd", sqlParms)
+            rdr.Close()
         Catch ex As Exception
             Exception = ex
             SubErrHandler(Exception.Message, 0, Exception.Source, "", MessageBoxIcon.Exclamation, True, True)

@@ -161,6 +161,20 @@ Public Class SendHoursTests
         End Using
     End Sub
 
+    ''' <summary>With no approved hours left unsent, the screen still opens on today and lists the sub/cons.</summary>
+    <Fact>
+    Public Sub OpensWithNoApprovedHoursLeftUnsent()
+        Dim data = HoursData("1", "ef_user_conhoursforbill", 42, "Sam Reyes", 7.75D, Lid(31), "0")
+        data.Tables("ef_time_minapprovednotsent_get").Rows.Clear()
+        data.Tables("ef_time_maxapprovednotsent_get").Rows.Clear()
+        Using service As New DataStandIn(data), dialogs As New Dialogs(), form = ShowScreen("frmSendHours")
+            Assert.Empty(dialogs.Shown)
+            Assert.Equal(Date.Today, Ctl(Of DateTimePicker)(form, "DPStartDate").Value.Date)
+            Assert.True(Ctl(Of TreeView)(form, "tvSubConwithHours").Visible)
+            Assert.Equal({"Sam Reyes"}, Ctl(Of TreeView)(form, "tvSubConwithHours").Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
+        End Using
+    End Sub
+
     ''' <summary>
     ''' The lists shown before sending, from the sample data: employees (a star marks hours outside
     ''' the entry period), sub/cons, and, with two cost centers, the employees of the chosen one.
