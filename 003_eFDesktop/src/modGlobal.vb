@@ -258,7 +258,12 @@ Module modGlobal
                                 ' the FYEndDate system setting. An empty or unparsable setting
                                 ' throws here, outside the Try below, so the exception reaches the
                                 ' caller.
-                                CommandParm(index) = Date.Parse(FnGettblSystemValue(Type:="FYEndDate", DbName:="eFAACT"))
+                                Try
+                                    CommandParm(index) = Date.Parse(FnGettblSystemValue(Type:="FYEndDate", DbName:="eFAACT"))
+                                Catch
+                                    eFConnection.Close()
+                                    Throw
+                                End Try
                             End If
                             objOleParam = New System.Data.OleDb.OleDbParameter
                             With objOleParam
@@ -474,6 +479,7 @@ Module modGlobal
                                         End If
                                     End If
                                 Next
+                                CellRow = Fws.UsedRange.Row + Fws.UsedRange.Rows.Count - 1
                                 SectionEnd = CellRow
                                 CellRow += 1
                             Else
@@ -524,6 +530,9 @@ Module modGlobal
 
             Catch ex
                 Call SubErrHandler(ex.Message, Display:=True, Log:=True)
+            Finally
+                If Not sqlReader Is Nothing Then sqlReader.Close()
+                eFConnection.Close()
             End Try
 
             With Fws.UsedRange.Font
@@ -769,7 +778,7 @@ Module modGlobal
                             i = 0
                             If Not sqlReader.FieldCount < ColTotalCnt Then
                                 For i = ColTotalCnt To sqlReader.FieldCount
-                                    If Not IsNumeric(.Cells(2, i).value) Then ColCntTotal += 1
+                                    If IsNumeric(.Cells(2, i).value) Then ColCntTotal += 1
                                 Next i
 
                                 'Readjust array to account for number of columns send to datareader
@@ -851,6 +860,9 @@ Module modGlobal
 
             Catch ex
                 Call SubErrHandler(ex.Message, Display:=True, Log:=True)
+            Finally
+                If Not sqlReader Is Nothing Then sqlReader.Close()
+                eFConnection.Close()
             End Try
 
             With Fws.UsedRange.Font
@@ -921,8 +933,9 @@ Module modGlobal
         Dim sqlReader As System.Data.OleDb.OleDbDataReader = Nothing
         Dim ex As System.Exception
         GetSSInfo = Nothing
+        Dim eFConnection As System.Data.OleDb.OleDbConnection = Nothing
         Try
-            Dim eFConnection As System.Data.OleDb.OleDbConnection = CreateOleDbConnection("eFAACT", Process:="sa")
+            eFConnection = CreateOleDbConnection("eFAACT", Process:="sa")
 
             If Not eFConnection.State = ConnectionState.Open Then
                 ex = New Exception("Could not connect to the eFAACT database...")
@@ -960,6 +973,9 @@ Module modGlobal
             ' Errors are logged, not shown, and the function returns Nothing, so the caller skips
             ' the totals.
             Call SubErrHandler(ex.Message, , ex.Source, ex.StackTrace, , , True)
+        Finally
+            If Not sqlReader Is Nothing Then sqlReader.Close()
+            If Not eFConnection Is Nothing Then eFConnection.Close()
         End Try
     End Function
 

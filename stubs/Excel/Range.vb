@@ -71,6 +71,13 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
         End Property
 
+        ''' <summary>The number of the range's first row.</summary>
+        Public ReadOnly Property Row As Integer
+            Get
+                Return Top
+            End Get
+        End Property
+
         Public ReadOnly Property Count As Integer
             Get
                 Select Case kind
@@ -94,7 +101,7 @@ Namespace Microsoft.Office.Interop.Excel
                     Yield kv.Value
                 Next
             Else
-                For row = Top To Bottom
+                For row As Integer = Top To Bottom
                     For column = Left To Right
                         Yield Sheet.GetCell(row, column, True)
                     Next
@@ -273,7 +280,7 @@ Namespace Microsoft.Office.Interop.Excel
             If TotalList Is Nothing Then Throw New ArgumentNullException(NameOf(TotalList))
             Dim groupColumn = Left + GroupBy - 1
             If Replace Then
-                For row = Bottom To Top + 1 Step -1
+                For row As Integer = Bottom To Top + 1 Step -1
                     If Sheet.IsSubtotalRow(row) Then
                         Sheet.DeleteRows(row, 1)
                         Bottom -= 1
@@ -282,7 +289,7 @@ Namespace Microsoft.Office.Interop.Excel
             End If
             Dim runs As New List(Of (First As Integer, Last As Integer))
             Dim start = 0
-            For row = Top + 1 To Bottom
+            For row As Integer = Top + 1 To Bottom
                 If Sheet.IsSubtotalRow(row) Then
                     If start > 0 Then runs.Add((start, row - 1))
                     start = 0
