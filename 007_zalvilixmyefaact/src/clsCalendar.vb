@@ -22,7 +22,7 @@ Public Class clsCalendar
         '
         For d As Integer = 1 To DateTime.DaysInMonth(Me.proMonth.Year, Me.proMonth.Month)
             ' A 30-day month yields 30 entries, added first day to last.
-            Dim _day As clsCalendarDay = New clsCalendarDay(DateTime.Parse(Me.proMonth.Month.ToString & "/" & d.ToString & "/" & Me.proMonth.Year.ToString))
+            Dim _day As clsCalendarDay = New clsCalendarDay(New DateTime(Me.proMonth.Year, Me.proMonth.Month, d))
             ' GetKey(1) and GetKey(Count) below read back the first and last day from this
             ' insertion order.
             Me.Add(_day.Day.Date, _day)
@@ -32,9 +32,9 @@ Public Class clsCalendar
             If ShowAll Then
                 ' Only rows whose StartDate falls inside the month are loaded, and type 1 is
                 ' always left out here. Without ShowAll, only statuses 1, 2, 3 and 5 are kept.
-                Me.TrngScheule = New clstblTrngSchedule("SELECT tblTrngSchedule.* FROM tblTrngSchedule WHERE (StartDate >= '" & Me.GetKey(1).Date & " 00:00:00' AND StartDate <= '" & Me.GetKey(Me.Count).Date & " 23:59:59' AND TrngTypeId <> 1) ORDER BY StartDate, EndDate")
+                Me.TrngScheule = New clstblTrngSchedule("SELECT tblTrngSchedule.* FROM tblTrngSchedule WHERE (StartDate >= '" & Me.GetKey(1).ToString("yyyyMMdd") & " 00:00:00' AND StartDate <= '" & Me.GetKey(Me.Count).ToString("yyyyMMdd") & " 23:59:59' AND TrngTypeId <> 1) ORDER BY StartDate, EndDate")
             Else
-                Me.TrngScheule = New clstblTrngSchedule("SELECT tblTrngSchedule.* FROM tblTrngSchedule WHERE (StartDate >= '" & Me.GetKey(1).Date & " 00:00:00' AND StartDate <= '" & Me.GetKey(Me.Count).Date & " 23:59:59' AND TrngTypeId <> 1 AND TrngStatusId IN (1, 2, 3, 5)) ORDER BY StartDate, EndDate")
+                Me.TrngScheule = New clstblTrngSchedule("SELECT tblTrngSchedule.* FROM tblTrngSchedule WHERE (StartDate >= '" & Me.GetKey(1).ToString("yyyyMMdd") & " 00:00:00' AND StartDate <= '" & Me.GetKey(Me.Count).ToString("yyyyMMdd") & " 23:59:59' AND TrngTypeId <> 1 AND TrngStatusId IN (1, 2, 3, 5)) ORDER BY StartDate, EndDate")
             End If
         Else
             '
@@ -42,15 +42,15 @@ Public Class clsCalendar
             If Filter.Length > 0 Then
                 ' "-" loads every type except 1, ignoring both TrainingTypeId and ShowAll.
                 If Filter = "-" Then
-                    Me.TrngScheule = New clstblTrngSchedule("SELECT tblTrngSchedule.* FROM tblTrngSchedule WHERE (StartDate >= '" & Me.GetKey(1).Date & " 00:00:00' AND StartDate <= '" & Me.GetKey(Me.Count).Date & " 23:59:59' AND TrngTypeId <> 1) ORDER BY StartDate, EndDate")
+                    Me.TrngScheule = New clstblTrngSchedule("SELECT tblTrngSchedule.* FROM tblTrngSchedule WHERE (StartDate >= '" & Me.GetKey(1).ToString("yyyyMMdd") & " 00:00:00' AND StartDate <= '" & Me.GetKey(Me.Count).ToString("yyyyMMdd") & " 23:59:59' AND TrngTypeId <> 1) ORDER BY StartDate, EndDate")
                 ElseIf TrainingTypeId = 5 Then
                     ' For type 5, Filter is a state name; single quotes are doubled so the value
                     ' stays inside the SQL string literal.
                     Dim state As String = Filter.Replace("'", "''")
                     If ShowAll Then
-                        Me.TrngScheule = New clstblTrngSchedule("SELECT tblTrngSchedule.* FROM tblTrngSchedule WHERE (StartDate >= '" & Me.GetKey(1).Date & " 00:00:00' AND StartDate <= '" & Me.GetKey(Me.Count).Date & " 23:59:59' AND TrngTypeId = " & TrainingTypeId & " AND State = '" & state & "') ORDER BY StartDate, EndDate")
+                        Me.TrngScheule = New clstblTrngSchedule("SELECT tblTrngSchedule.* FROM tblTrngSchedule WHERE (StartDate >= '" & Me.GetKey(1).ToString("yyyyMMdd") & " 00:00:00' AND StartDate <= '" & Me.GetKey(Me.Count).ToString("yyyyMMdd") & " 23:59:59' AND TrngTypeId = " & TrainingTypeId & " AND State = '" & state & "') ORDER BY StartDate, EndDate")
                     Else
-                        Me.TrngScheule = New clstblTrngSchedule("SELECT tblTrngSchedule.* FROM tblTrngSchedule WHERE (StartDate >= '" & Me.GetKey(1).Date & " 00:00:00' AND StartDate <= '" & Me.GetKey(Me.Count).Date & " 23:59:59' AND TrngTypeId = " & TrainingTypeId & " AND State = '" & state & "' AND TrngStatusId IN (1, 2, 3, 5)) ORDER BY StartDate, EndDate")
+                        Me.TrngScheule = New clstblTrngSchedule("SELECT tblTrngSchedule.* FROM tblTrngSchedule WHERE (StartDate >= '" & Me.GetKey(1).ToString("yyyyMMdd") & " 00:00:00' AND StartDate <= '" & Me.GetKey(Me.Count).ToString("yyyyMMdd") & " 23:59:59' AND TrngTypeId = " & TrainingTypeId & " AND State = '" & state & "' AND TrngStatusId IN (1, 2, 3, 5)) ORDER BY StartDate, EndDate")
                     End If
                 Else
                     '
@@ -59,16 +59,16 @@ Public Class clsCalendar
                     ' A non-numeric Filter leaves eventTypeId at 0.
                     Integer.TryParse(Filter, eventTypeId)
                     If ShowAll Then
-                        Me.TrngScheule = New clstblTrngSchedule("SELECT tblTrngSchedule.* FROM tblTrngSchedule WHERE (StartDate >= '" & Me.GetKey(1).Date & " 00:00:00' AND StartDate <= '" & Me.GetKey(Me.Count).Date & " 23:59:59' AND TrngTypeId = " & TrainingTypeId & " AND EventTypeId = " & eventTypeId & ") ORDER BY StartDate, EndDate")
+                        Me.TrngScheule = New clstblTrngSchedule("SELECT tblTrngSchedule.* FROM tblTrngSchedule WHERE (StartDate >= '" & Me.GetKey(1).ToString("yyyyMMdd") & " 00:00:00' AND StartDate <= '" & Me.GetKey(Me.Count).ToString("yyyyMMdd") & " 23:59:59' AND TrngTypeId = " & TrainingTypeId & " AND EventTypeId = " & eventTypeId & ") ORDER BY StartDate, EndDate")
                     Else
-                        Me.TrngScheule = New clstblTrngSchedule("SELECT tblTrngSchedule.* FROM tblTrngSchedule WHERE (StartDate >= '" & Me.GetKey(1).Date & " 00:00:00' AND StartDate <= '" & Me.GetKey(Me.Count).Date & " 23:59:59' AND TrngTypeId = " & TrainingTypeId & " AND EventTypeId = " & eventTypeId & " AND TrngStatusId IN (1, 2, 3, 5)) ORDER BY StartDate, EndDate")
+                        Me.TrngScheule = New clstblTrngSchedule("SELECT tblTrngSchedule.* FROM tblTrngSchedule WHERE (StartDate >= '" & Me.GetKey(1).ToString("yyyyMMdd") & " 00:00:00' AND StartDate <= '" & Me.GetKey(Me.Count).ToString("yyyyMMdd") & " 23:59:59' AND TrngTypeId = " & TrainingTypeId & " AND EventTypeId = " & eventTypeId & " AND TrngStatusId IN (1, 2, 3, 5)) ORDER BY StartDate, EndDate")
                     End If
                 End If
             Else
                 If ShowAll Then
-                    Me.TrngScheule = New clstblTrngSchedule("SELECT tblTrngSchedule.* FROM tblTrngSchedule WHERE (StartDate >= '" & Me.GetKey(1).Date & " 00:00:00' AND StartDate <= '" & Me.GetKey(Me.Count).Date & " 23:59:59' AND TrngTypeId = " & TrainingTypeId & ") ORDER BY StartDate, EndDate")
+                    Me.TrngScheule = New clstblTrngSchedule("SELECT tblTrngSchedule.* FROM tblTrngSchedule WHERE (StartDate >= '" & Me.GetKey(1).ToString("yyyyMMdd") & " 00:00:00' AND StartDate <= '" & Me.GetKey(Me.Count).ToString("yyyyMMdd") & " 23:59:59' AND TrngTypeId = " & TrainingTypeId & ") ORDER BY StartDate, EndDate")
                 Else
-                    Me.TrngScheule = New clstblTrngSchedule("SELECT tblTrngSchedule.* FROM tblTrngSchedule WHERE (StartDate >= '" & Me.GetKey(1).Date & " 00:00:00' AND StartDate <= '" & Me.GetKey(Me.Count).Date & " 23:59:59' AND TrngTypeId = " & TrainingTypeId & " AND TrngStatusId IN (1, 2, 3, 5)) ORDER BY StartDate, EndDate")
+                    Me.TrngScheule = New clstblTrngSchedule("SELECT tblTrngSchedule.* FROM tblTrngSchedule WHERE (StartDate >= '" & Me.GetKey(1).ToString("yyyyMMdd") & " 00:00:00' AND StartDate <= '" & Me.GetKey(Me.Count).ToString("yyyyMMdd") & " 23:59:59' AND TrngTypeId = " & TrainingTypeId & " AND TrngStatusId IN (1, 2, 3, 5)) ORDER BY StartDate, EndDate")
                 End If
             End If
         End If
@@ -90,7 +90,7 @@ Public Class clsCalendar
                 Do
                     ' Days past the month end are not keys and are skipped. An event from the 30th
                     ' to the 2nd of a 31-day month fills only the 30th and 31st.
-                    If Me.ContainsKey(DateAdd(DateInterval.Day, loop_count, Me.TrngScheule(_s).StartDate.Date)) Then
+                    If i <> -1 AndAlso Me.ContainsKey(DateAdd(DateInterval.Day, loop_count, Me.TrngScheule(_s).StartDate.Date)) Then
                         With Me.Item(DateAdd(DateInterval.Day, loop_count, Me.TrngScheule(_s).StartDate.Date)).Item(i)
                             .ScheduleId = scheduleId
                             .BackgroundColor = c
@@ -99,7 +99,7 @@ Public Class clsCalendar
                     '
                     loop_count += 1
                 Loop Until DateAdd(DateInterval.Day, loop_count, Me.TrngScheule(_s).StartDate.Date) > Me.TrngScheule(_s).EndDate.Date
-            Else
+            ElseIf Me(Me.TrngScheule(_s).StartDate.Date).GetNextAvailableIndex <> -1 Then
                 ' A single-day event takes the lowest free slot on its start day.
                 With Me.Item(Me.TrngScheule(_s).StartDate.Date).Item(Me(Me.TrngScheule(_s).StartDate.Date).GetNextAvailableIndex)
                     .ScheduleId = Me.TrngScheule(_s).ScheduleId
