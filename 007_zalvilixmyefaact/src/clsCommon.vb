@@ -483,7 +483,7 @@ Public Class clsCommon
 
       ' Double quotes are removed so timeout="30" splits into "timeout" and "30". Attributes are
       ' split on spaces only.
-      ins = f.Substring(iStart, iEnd + 2 - iStart).Replace(Chr(34), "").Split(" ")
+      ins = f.Substring(iStart, iEnd + 2 - iStart).Replace(Chr(34), "").Replace("/>", "").Split(" ")
 
       For index = 0 To ins.Length - 1
         If ins(index).ToLower.Contains("timeout") Then

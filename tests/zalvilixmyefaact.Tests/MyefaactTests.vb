@@ -74,4 +74,16 @@ Public Class MyefaactTests
         Assert.Empty(Customer.tblActivationWorkstation)
     End Sub
 
+    <Fact>
+    Public Sub TimeOutIsReadWhenItIsTheLastAttributeBeforeTheClosingSlash()
+        Dim File As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllText(File, "<configuration><system.web><authentication mode=""Forms""><forms loginUrl=""login.aspx"" timeout=""45""/></authentication></system.web></configuration>")
+        Dim TimeOut As Integer = 20
+        Dim Failure As Exception = Nothing
+        clsCommon.GetTimeOut(File, TimeOut, Failure)
+        IO.File.Delete(File)
+        Assert.Null(Failure)
+        Assert.Equal(45, TimeOut)
+    End Sub
+
 End Class
