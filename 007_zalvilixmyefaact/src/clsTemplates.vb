@@ -246,7 +246,7 @@ Public Class clstblTemplateCategory_row
 End Class
 
 ''' <summary>
-''' Template parameter rows loaded by one query, keyed by templateid. The empty constructor
+''' Template parameter rows loaded by one query, keyed by parmid. The empty constructor
 ''' creates an empty set without touching the database.
 ''' </summary>
 Public Class clstblTemplateParameter
@@ -298,11 +298,11 @@ Public Class clstblTemplateParameter
                         ' IsDirty = False.
                         .ResetDirty()
                     End With
-                    ' The collection is keyed by templateid, so it holds one row per template.
-                    ' A second row with the same templateid makes Add throw; the exception is
-                    ' stored, loading stops, and the rows added before it stay in the
-                    ' collection.
-                    Me.Add(rec.templateid, rec)
+                    ' The collection is keyed by parmid, so a template may have any number of
+                    ' parameter rows. A second row with the same parmid makes Add throw; the
+                    ' exception is stored, loading stops, and the rows added before it stay in
+                    ' the collection.
+                    Me.Add(rec.parmid, rec)
                 End While
 
             End If
