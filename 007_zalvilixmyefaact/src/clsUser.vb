@@ -159,7 +159,8 @@ Public Class clsUser
                 proCookieExists = True
                 proEmployeeListID = rd.Item(rd.GetOrdinal("EmployeeListID"))
                 proCustomerID = rd.Item(rd.GetOrdinal("CustomerID"))
-                proUsername = Username
+                proUsername = rd.Item(rd.GetOrdinal("Username"))
+                proEmail = Email
                 proPassword = Password
             Else
                 Throw New Exception("@Login Failed...")
