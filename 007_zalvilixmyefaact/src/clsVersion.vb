@@ -41,6 +41,11 @@ Public Class clsVersion
     ''' and Minor2 1, and Minor3 stays -1. Parts after the fourth are ignored.
     ''' </summary>
     Private Sub LoadVersion()
+        proVersionMajor = -1
+        proVersionMinor1 = -1
+        proVersionMinor2 = -1
+        proVersionMinor3 = -1
+        If Trim(proVersion).Length = 0 Then Exit Sub
         Dim BaseArray() As String = proVersion.Split(".")
         Dim I As Integer
         For I = 0 To BaseArray.Length - 1

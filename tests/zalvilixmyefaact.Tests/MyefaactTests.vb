@@ -86,4 +86,16 @@ Public Class MyefaactTests
         Assert.Equal(45, TimeOut)
     End Sub
 
+    <Fact>
+    Public Sub VersionSetToShorterOrBlankTextClearsTheMissingParts()
+        Dim V As New clsVersion("4.6.1.2")
+        V.Version = "5.1"
+        Assert.Equal(5, V.VersionMajor)
+        Assert.Equal(1, V.VersionMinor1)
+        Assert.Equal(-1, V.VersionMinor2)
+        Assert.Equal(-1, V.VersionMinor3)
+        V.Version = ""
+        Assert.Equal(-1, V.VersionMajor)
+    End Sub
+
 End Class
