@@ -183,8 +183,8 @@ Public Class clstblActivationWorkstation_row
             ' SqlClient treats a parameter whose value is Nothing as not supplied, so Nothing is
             ' sent as an empty string.
             SCM.Parameters.AddWithValue("@ComputerName", If(proComputerName, String.Empty))
-            ' A user name of "N/A" is sent as an empty string, and so is Nothing.
-            SCM.Parameters.AddWithValue("@UserName", IIf(proUserName = "N/A", "", If(proUserName, String.Empty)))
+            ' A user name of "N\A" is sent as an empty string, and so is Nothing.
+            SCM.Parameters.AddWithValue("@UserName", IIf(proUserName = "N\A", "", If(proUserName, String.Empty)))
             SCM.CommandType = CommandType.Text
             SCM.ExecuteNonQuery()
             SCM = Nothing
