@@ -7,8 +7,8 @@ Imports zalvilix.sql
 ''' </summary>
 Public Class clstblActivationCompanyFile_row
     ''' <summary>
-    ''' Set by any method that fails. The Update methods clear it first. Load and Deactivate do not,
-    ''' so an older error can still be present after they succeed.
+    ''' Set by any method that fails. The Update methods and Load clear it first. Deactivate does not,
+    ''' so an older error can still be present after it succeeds.
     ''' </summary>
     Public Exception As Exception
     ''' <summary>
@@ -20,6 +20,7 @@ Public Class clstblActivationCompanyFile_row
     Public Sub Load()
         Dim conn As SqlClient.SqlConnection = Nothing
         Dim rdr As SqlClient.SqlDataReader = Nothing
+        Exception = Nothing
 
         Try
 
@@ -983,7 +984,7 @@ Public Class clstblActivationCompanyFile_row
             ' The date goes out in an NVarChar parameter. The procedure receives a text form of
             ' the date rather than a datetime value, so it must accept and convert that text.
             parm.SqlDbType = SqlDbType.NVarChar
-            parm.SqlValue = proLastUsed_SSO
+            parm.SqlValue = proLastUsed_SSO.ToString("yyyy-MM-ddTHH:mm:ss.fff", System.Globalization.CultureInfo.InvariantCulture)
             cmd.Parameters.Add(parm)
 
             cmd.CommandTimeout = 120
