@@ -818,6 +818,11 @@ Public Class clstblContact_row
     Value = Value & "proUserDataString" & Chr(191) & proUserDataString & Chr(192)
     Value = Value & "proIsCorpAdmin" & Chr(191) & proIsCorpAdmin.ToString & Chr(192)
     Value = Value & "proDenyAllExceptFilePortal" & Chr(191) & proDenyAllExceptFilePortal.ToString & Chr(192)
+    Value = Value & "proefGCLogin" & Chr(191) & proefGCLogin & Chr(192)
+    Value = Value & "proIsHelpDesk" & Chr(191) & proIsHelpDesk.ToString & Chr(192)
+    Value = Value & "proIsZalvilixEmployee" & Chr(191) & proIsZalvilixEmployee.ToString & Chr(192)
+    Value = Value & "proIsHelpDeskAdmin" & Chr(191) & proIsHelpDeskAdmin.ToString & Chr(192)
+    Value = Value & "proHelpDeskAlias" & Chr(191) & proHelpDeskAlias & Chr(192)
     Value = Value & "Exception" & Chr(191) & lExceptionText
     Return Value
   End Function
@@ -856,6 +861,16 @@ Public Class clstblContact_row
             proIsCorpAdmin = CType(subfields(1), Boolean)
           Case "proDenyAllExceptFilePortal"
             proDenyAllExceptFilePortal = CType(subfields(1), Boolean)
+          Case "proefGCLogin"
+            proefGCLogin = subfields(1)
+          Case "proIsHelpDesk"
+            proIsHelpDesk = CType(subfields(1), Boolean)
+          Case "proIsZalvilixEmployee"
+            proIsZalvilixEmployee = CType(subfields(1), Boolean)
+          Case "proIsHelpDeskAdmin"
+            proIsHelpDeskAdmin = CType(subfields(1), Boolean)
+          Case "proHelpDeskAlias"
+            proHelpDeskAlias = subfields(1)
           Case "Exception"
             If (subfields(1).Length > 0) Then Exception = New System.Exception(subfields(1))
         End Select
