@@ -83,6 +83,8 @@ Public Class clstblCoupon_row
                 If Not rd.IsDBNull(rd.GetOrdinal("ContactId")) Then
                     Me.ContactId = rd.Item(rd.GetOrdinal("ContactId"))
                 End If
+
+                ResetDirty()
     
                 If Not rd.IsDBNull(rd.GetOrdinal("StartDate")) Then
                     proStartDate = rd.Item(rd.GetOrdinal("StartDate"))
@@ -180,6 +182,8 @@ Public Class clstblCoupon_row
                 If Not rd.IsDBNull(rd.GetOrdinal("ContactId")) Then
                     Me.ContactId = rd.Item(rd.GetOrdinal("ContactId"))
                 End If
+
+                ResetDirty()
     
                 If Not rd.IsDBNull(rd.GetOrdinal("StartDate")) Then
                     proStartDate = rd.Item(rd.GetOrdinal("StartDate"))
