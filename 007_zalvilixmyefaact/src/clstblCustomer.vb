@@ -213,26 +213,30 @@ Public Class clstblCustomer
                         .ParameterName = Parms(index).Name
                         .SqlDbType = Parms(index).DataType
                         Select Case Parms(index).DataType
-                            Case SqlDbType.BigInt, SqlDbType.Int, SqlDbType.SmallInt
+                            Case SqlDbType.BigInt
+                                .Value = CType(Parms(index).Value, Long)
+                            Case SqlDbType.Int, SqlDbType.SmallInt
                                 .Value = CType(Parms(index).Value, Integer)
                             Case SqlDbType.Bit
                                 .Value = CType(Parms(index).Value, Boolean)
                             Case SqlDbType.Date, SqlDbType.DateTime, SqlDbType.DateTime2
                                 .Value = CType(Parms(index).Value, DateTime)
-                            Case SqlDbType.Decimal, SqlDbType.Float, SqlDbType.Money
+                            Case SqlDbType.Decimal, SqlDbType.Money
+                                .Value = CType(Parms(index).Value, [Decimal])
+                            Case SqlDbType.Float
                                 .Value = CType(Parms(index).Value, [Double])
                             Case SqlDbType.NChar, SqlDbType.NText, SqlDbType.NVarChar, SqlDbType.Text, SqlDbType.VarChar
                                 .Value = Parms(index).Value
-                            Case SqlDbType.Binary
-                            Case SqlDbType.Char
-                            Case SqlDbType.Image
-                            Case SqlDbType.Real
-                            Case SqlDbType.UniqueIdentifier
-                            Case SqlDbType.SmallDateTime
-                            Case SqlDbType.SmallMoney
-                            Case SqlDbType.Timestamp
-                            Case SqlDbType.TinyInt
-                            Case SqlDbType.VarBinary
+                            Case SqlDbType.Binary : .Value = Parms(index).Value
+                            Case SqlDbType.Char : .Value = Parms(index).Value
+                            Case SqlDbType.Image : .Value = Parms(index).Value
+                            Case SqlDbType.Real : .Value = Parms(index).Value
+                            Case SqlDbType.UniqueIdentifier : .Value = Parms(index).Value
+                            Case SqlDbType.SmallDateTime : .Value = Parms(index).Value
+                            Case SqlDbType.SmallMoney : .Value = Parms(index).Value
+                            Case SqlDbType.Timestamp : .Value = Parms(index).Value
+                            Case SqlDbType.TinyInt : .Value = Parms(index).Value
+                            Case SqlDbType.VarBinary : .Value = Parms(index).Value
                         End Select
                     End With
                     SenderSQLCommand.Parameters.Add(sqlParameter)
@@ -247,26 +251,30 @@ Public Class clstblCustomer
                         .ParameterName = Parms(index).Name
                         .SqlDbType = Parms(index).DataType
                         Select Case Parms(index).DataType
-                            Case SqlDbType.BigInt, SqlDbType.Int, SqlDbType.SmallInt
+                            Case SqlDbType.BigInt
+                                .Value = CType(Parms(index).Value, Long)
+                            Case SqlDbType.Int, SqlDbType.SmallInt
                                 .Value = CType(Parms(index).Value, Integer)
                             Case SqlDbType.Bit
                                 .Value = CType(Parms(index).Value, Boolean)
                             Case SqlDbType.Date, SqlDbType.DateTime, SqlDbType.DateTime2
                                 .Value = CType(Parms(index).Value, DateTime)
-                            Case SqlDbType.Decimal, SqlDbType.Float, SqlDbType.Money
+                            Case SqlDbType.Decimal, SqlDbType.Money
+                                .Value = CType(Parms(index).Value, [Decimal])
+                            Case SqlDbType.Float
                                 .Value = CType(Parms(index).Value, [Double])
                             Case SqlDbType.NChar, SqlDbType.NText, SqlDbType.NVarChar, SqlDbType.Text, SqlDbType.VarChar
                                 .Value = Parms(index).Value
-                            Case SqlDbType.Binary
-                            Case SqlDbType.Char
-                            Case SqlDbType.Image
-                            Case SqlDbType.Real
-                            Case SqlDbType.UniqueIdentifier
-                            Case SqlDbType.SmallDateTime
-                            Case SqlDbType.SmallMoney
-                            Case SqlDbType.Timestamp
-                            Case SqlDbType.TinyInt
-                            Case SqlDbType.VarBinary
+                            Case SqlDbType.Binary : .Value = Parms(index).Value
+                            Case SqlDbType.Char : .Value = Parms(index).Value
+                            Case SqlDbType.Image : .Value = Parms(index).Value
+                            Case SqlDbType.Real : .Value = Parms(index).Value
+                            Case SqlDbType.UniqueIdentifier : .Value = Parms(index).Value
+                            Case SqlDbType.SmallDateTime : .Value = Parms(index).Value
+                            Case SqlDbType.SmallMoney : .Value = Parms(index).Value
+                            Case SqlDbType.Timestamp : .Value = Parms(index).Value
+                            Case SqlDbType.TinyInt : .Value = Parms(index).Value
+                            Case SqlDbType.VarBinary : .Value = Parms(index).Value
                         End Select
                     End With
                     SenderSQLCommand2.Parameters.Add(sqlParameter)
