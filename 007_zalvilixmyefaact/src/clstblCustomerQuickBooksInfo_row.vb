@@ -116,6 +116,7 @@ Public Class clstblCustomerQuickBooksInfo_row
     ''' </summary>
     Public Sub Insert(ByVal CustomerId As Integer)
 
+        Me.Exception = Nothing
         Dim exp As Exception = Nothing
         Dim SQLClientConnection As SqlClient.SqlConnection = Nothing
         Dim SQLClientParameter As SqlClient.SqlParameter = Nothing
@@ -163,7 +164,7 @@ Public Class clstblCustomerQuickBooksInfo_row
             SQLClientCommand.CommandType = CommandType.StoredProcedure
             SQLClientCommand.ExecuteNonQuery()
         Catch ex As Exception
-            exp = ex
+            Me.Exception = ex
         Finally
             ' Wrapped so that a connection still Nothing after a failed open does not raise a
             ' second exception from the Finally block.
