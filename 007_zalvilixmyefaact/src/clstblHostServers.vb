@@ -117,12 +117,12 @@ Public Class clstblHostServers
 		' Only servers with fewer than 1000 customers can be chosen. If none qualify or the
 		' collection is empty, the result is -1. Ties go to the first server met, because the
 		' test is strictly less than. A server whose count could not be read keeps -1, so it
-		' wins over every counted server. Example: counts 12, 7, 7 pick the first server with
+		' is skipped. Example: counts 12, 7, 7 pick the first server with
 		' 7.
 		Dim Low As Integer = 1000
 		Dim LowKey As Integer = -1
 		For Each i As Integer In Keys
-			If Item(i).NumberOfCustomersAssigned < Low Then
+			If Item(i).NumberOfCustomersAssigned >= 0 AndAlso Item(i).NumberOfCustomersAssigned < Low Then
 				Low = Item(i).NumberOfCustomersAssigned
 				LowKey = i
 			End If
