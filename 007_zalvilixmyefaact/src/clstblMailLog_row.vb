@@ -173,6 +173,7 @@ Public Class clstblMailLog_row
     End Get
     Set(ByVal Value As Integer)
       proActionInitiatedBy = Value
+      dirtyActionInitiatedBy = True
     End Set
   End Property
 

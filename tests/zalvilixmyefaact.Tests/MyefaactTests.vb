@@ -98,4 +98,10 @@ Public Class MyefaactTests
         Assert.Equal(-1, V.VersionMajor)
     End Sub
 
+    <Fact>
+    Public Sub ChangingWhoInitiatedAMailMakesItDirty()
+        Dim Entry As New clstblMailLog_row With {.ActionInitiatedBy = 711}
+        Assert.True(Entry.IsDirty)
+    End Sub
+
 End Class
