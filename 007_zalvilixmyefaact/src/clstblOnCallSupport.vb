@@ -168,10 +168,11 @@ Public Class clstblOnCallSupport_row
             If cn.State <> ConnectionState.Open Then Throw New Exception("Can't connect to database...")
             Dim cmd As SqlCommand = cn.CreateCommand
             cmd.CommandTimeout = 120
-            ' Only the date part is sent, as text in the current culture's format. The mail
+            ' Only the date part is sent, as a parameter. The mail
             ' address is a parameter, and Nothing is sent as an empty string.
-            cmd.CommandText = "INSERT INTO tblOnCallSupport(StartDate, EndDate, txtMailAddr) VALUES('" & proStartDate.Date &
-                              "', '" & proEndDate.Date & "', @txtMailAddr)"
+            cmd.CommandText = "INSERT INTO tblOnCallSupport(StartDate, EndDate, txtMailAddr) VALUES(@StartDate, @EndDate, @txtMailAddr)"
+            cmd.Parameters.AddWithValue("@StartDate", proStartDate.Date)
+            cmd.Parameters.AddWithValue("@EndDate", proEndDate.Date)
             cmd.Parameters.AddWithValue("@txtMailAddr", If(proTxtMailAddr, String.Empty))
             cmd.CommandType = CommandType.Text
             cmd.ExecuteNonQuery()
@@ -196,7 +197,9 @@ Public Class clstblOnCallSupport_row
             cmd.CommandTimeout = 120
             ' The row is chosen by proID. With the default of -1 no row matches, and no error is
             ' raised.
-            cmd.CommandText = "UPDATE tblOnCallSupport SET StartDate = '" & proStartDate.Date & "', EndDate = '" & proEndDate.Date & "', txtMailAddr = @txtMailAddr WHERE ID = " & proID
+            cmd.CommandText = "UPDATE tblOnCallSupport SET StartDate = @StartDate, EndDate = @EndDate, txtMailAddr = @txtMailAddr WHERE ID = " & proID
+            cmd.Parameters.AddWithValue("@StartDate", proStartDate.Date)
+            cmd.Parameters.AddWithValue("@EndDate", proEndDate.Date)
             cmd.Parameters.AddWithValue("@txtMailAddr", If(proTxtMailAddr, String.Empty))
             cmd.CommandType = CommandType.Text
             cmd.ExecuteNonQuery()
