@@ -237,7 +237,7 @@ Public Class clstblSendMessageGroups_row
             With sqlParameter1
                 .ParameterName = "ParmDataType"
                 .SqlDbType = SqlDbType.Int
-                If dirtyParmName Then
+                If dirtyParmDataType Then
                     .SqlValue = proParmDataType
                 Else
                     .SqlValue = DBNull.Value
