@@ -129,8 +129,11 @@ Public Class clstblTrngSchedule
 
             SQLClientCommand = SQLClientConnection.CreateCommand
             SQLClientCommand.CommandTimeout = 120
-            ' This condition must stay identical to the UPDATE below, so that exactly the exported
-            ' set gets an ExportDate.
+            ' The UPDATE below repeats this condition and is limited to the ScheduleIds read here,
+            ' so exactly the exported set gets an ExportDate, stamped with the time taken before
+            ' this SELECT.
+            Dim ExportStamp As Date = Date.Now
+            Dim ExportedIds As New List(Of Object)
             SQLClientCommand.CommandText = "SELECT * FROM tblTrngSchedule WHERE ((TrngStatusId = 1 AND ExportDate IS NULL) OR (TrngStatusId = 1 AND ExportDate <= EventModifiedDate))"
             SQLClientCommand.CommandType = CommandType.Text
             SQLClientReader = SQLClientCommand.ExecuteReader()
@@ -179,7 +182,7 @@ Public Class clstblTrngSchedule
                     ' The Date is converted to text, which prints only the date part in the
                     ' current culture's short format.
                     t = t.Replace("{StartDate}", CDate(SQLClientReader.Item(SQLClientReader.GetOrdinal("StartDate"))).Date)
-                    t = t.Replace("{EndDate}", CDate(SQLClientReader.Item(SQLClientReader.GetOrdinal("StartDate"))).Date)
+                    t = t.Replace("{EndDate}", CDate(SQLClientReader.Item(SQLClientReader.GetOrdinal("EndDate"))).Date)
                     ' "t" is the culture's short time pattern, e.g. "2:30 PM" under en-US.
                     t = t.Replace("{StartTime}", Format(CDate(SQLClientReader.Item(SQLClientReader.GetOrdinal("StartDate"))), "t"))
                     t = t.Replace("{EndTime}", Format(CDate(SQLClientReader.Item(SQLClientReader.GetOrdinal("EndDate"))), "t"))
@@ -205,6 +208,7 @@ Public Class clstblTrngSchedule
                     End If
 
                     LogFileWriter.WriteLine(t)
+                    ExportedIds.Add(SQLClientReader.Item(SQLClientReader.GetOrdinal("ScheduleId")))
                 Loop
                 ' Closed here so the file is complete before rows are stamped; the second Close in
                 ' Finally is harmless.
@@ -215,10 +219,13 @@ Public Class clstblTrngSchedule
 
                 SQLClientCommand.CommandTimeout = 120
                 With SQLClientCommand
-                    .CommandText = "UPDATE tblTrngSchedule SET ExportDate = @ExportDate WHERE ((TrngStatusId = 1 AND ExportDate IS NULL) OR (TrngStatusId = 1 AND ExportDate <= EventModifiedDate))"
-                    ' A row edited after this moment gets a later EventModifiedDate and is
+                    .CommandText = "UPDATE tblTrngSchedule SET ExportDate = @ExportDate WHERE ((TrngStatusId = 1 AND ExportDate IS NULL) OR (TrngStatusId = 1 AND ExportDate <= EventModifiedDate)) AND ScheduleId IN (@ScheduleId" & String.Join(", @ScheduleId", Enumerable.Range(0, ExportedIds.Count)) & ")"
+                    For index As Integer = 0 To ExportedIds.Count - 1
+                        .Parameters.AddWithValue("@ScheduleId" & index, ExportedIds(index))
+                    Next
+                    ' A row edited after the SELECT began gets a later EventModifiedDate and is
                     ' exported again. Because of <=, equal timestamps also re-export.
-                    .Parameters.AddWithValue("@ExportDate", Date.Now)
+                    .Parameters.AddWithValue("@ExportDate", ExportStamp)
                     .CommandType = CommandType.Text
                     .ExecuteNonQuery()
                 End With
