@@ -486,6 +486,7 @@ Public Class clstblTrngSchedule_row
         End Get
         Set(value As Double)
             proActualPrice = value
+            dirtyActualPrice = True
         End Set
     End Property
     '***************************************************************
@@ -494,7 +495,7 @@ Public Class clstblTrngSchedule_row
     Public ReadOnly Property IsDirty As Boolean
         Get
             ' Insert and Update do not consult these flags; they send every field regardless.
-            Return dirtyScheduleId Or dirtyEventTypeId Or dirtyStartDate Or dirtyEndDate Or dirtyLocation Or
+            Return dirtyScheduleId Or dirtyEventTypeId Or dirtyStartDate Or dirtyEndDate Or dirtyLocation Or dirtyState Or
                    dirtyTrngTypeId Or dirtyTrngStatusId Or dirtyPrimaryInstructor Or dirtyAlternateInstructor Or
                    dirtyNote Or dirtyStoreUrl Or dirtyEventCreatedBy Or dirtyEventCreatedDate Or
                    dirtyEventModifiedBy Or dirtyEventModifiedDate Or dirtyInstAssignedBy Or

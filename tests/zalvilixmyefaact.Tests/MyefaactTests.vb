@@ -104,4 +104,12 @@ Public Class MyefaactTests
         Assert.True(Entry.IsDirty)
     End Sub
 
+    <Fact>
+    Public Sub ChangingPriceOrStateMakesATrainingEventDirty()
+        Dim Priced As New clstblTrngSchedule_row With {.ActualPrice = 149.0}
+        Assert.True(Priced.IsDirty)
+        Dim Moved As New clstblTrngSchedule_row With {.State = "OH"}
+        Assert.True(Moved.IsDirty)
+    End Sub
+
 End Class
