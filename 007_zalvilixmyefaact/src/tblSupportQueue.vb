@@ -14,14 +14,18 @@ Public Class tblSupportQueue
     ''' </summary>
     Protected Sub New(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
         MyBase.New(info, context)
+        For Each e As System.Runtime.Serialization.SerializationEntry In info
+            If e.Name = "DT" Then DT = CType(e.Value, DataTable)
+        Next
     End Sub
     ''' <summary>
-    ''' Writes only what the base dictionary serializes. The demand limits callers to those allowed
+    ''' Writes what the base dictionary serializes, plus the data table. The demand limits callers to those allowed
     ''' to use serialization formatters.
     ''' </summary>
     <System.Security.Permissions.SecurityPermission(System.Security.Permissions.SecurityAction.Demand, SerializationFormatter:=True)>
     Public Overrides Sub GetObjectData(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
         MyBase.GetObjectData(info, context)
+        info.AddValue("DT", DT)
     End Sub
     Public Sub New()
     End Sub
@@ -62,25 +66,29 @@ Public Class tblSupportQueue
                         .ParameterName = Parms(i).Name
                         .SqlDbType = Parms(i).DataType
                         Select Case Parms(i).DataType
-                            Case SqlDbType.Int, SqlDbType.BigInt, SqlDbType.SmallInt
+                            Case SqlDbType.BigInt
+                                .Value = CLng(Parms(i).Value)
+                            Case SqlDbType.Int, SqlDbType.SmallInt
                                 .Value = CInt(Parms(i).Value)
                             Case SqlDbType.Date, SqlDbType.DateTime, SqlDbType.DateTime2
                                 .Value = CDate(Parms(i).Value)
-                            Case SqlDbType.Money, SqlDbType.Decimal, SqlDbType.Float
+                            Case SqlDbType.Money, SqlDbType.Decimal
+                                .Value = CDec(Parms(i).Value)
+                            Case SqlDbType.Float
                                 .Value = CDbl(Parms(i).Value)
                             Case SqlDbType.Text, SqlDbType.NText, SqlDbType.VarChar, SqlDbType.NVarChar, SqlDbType.NChar
                                 .Value = Parms(i).Value
                             Case SqlDbType.Bit : .Value = CBool(Parms(i).Value)
-                            Case SqlDbType.Binary
-                            Case SqlDbType.Timestamp
-                            Case SqlDbType.Char
-                            Case SqlDbType.Image
-                            Case SqlDbType.Real
-                            Case SqlDbType.SmallDateTime
-                            Case SqlDbType.SmallMoney
-                            Case SqlDbType.TinyInt
-                            Case SqlDbType.UniqueIdentifier
-                            Case SqlDbType.VarBinary
+                            Case SqlDbType.Binary : .Value = Parms(i).Value
+                            Case SqlDbType.Timestamp : .Value = Parms(i).Value
+                            Case SqlDbType.Char : .Value = Parms(i).Value
+                            Case SqlDbType.Image : .Value = Parms(i).Value
+                            Case SqlDbType.Real : .Value = Parms(i).Value
+                            Case SqlDbType.SmallDateTime : .Value = Parms(i).Value
+                            Case SqlDbType.SmallMoney : .Value = Parms(i).Value
+                            Case SqlDbType.TinyInt : .Value = Parms(i).Value
+                            Case SqlDbType.UniqueIdentifier : .Value = Parms(i).Value
+                            Case SqlDbType.VarBinary : .Value = Parms(i).Value
                         End Select
                     End With
                     cmdR.Parameters.Add(parm1R)
@@ -89,25 +97,29 @@ Public Class tblSupportQueue
                         .ParameterName = Parms(i).Name
                         .SqlDbType = Parms(i).DataType
                         Select Case Parms(i).DataType
-                            Case SqlDbType.Int, SqlDbType.BigInt, SqlDbType.SmallInt
+                            Case SqlDbType.BigInt
+                                .Value = CLng(Parms(i).Value)
+                            Case SqlDbType.Int, SqlDbType.SmallInt
                                 .Value = CInt(Parms(i).Value)
                             Case SqlDbType.Date, SqlDbType.DateTime, SqlDbType.DateTime2
                                 .Value = CDate(Parms(i).Value)
-                            Case SqlDbType.Money, SqlDbType.Decimal, SqlDbType.Float
+                            Case SqlDbType.Money, SqlDbType.Decimal
+                                .Value = CDec(Parms(i).Value)
+                            Case SqlDbType.Float
                                 .Value = CDbl(Parms(i).Value)
                             Case SqlDbType.Text, SqlDbType.NText, SqlDbType.VarChar, SqlDbType.NVarChar, SqlDbType.NChar
                                 .Value = Parms(i).Value
                             Case SqlDbType.Bit : .Value = CBool(Parms(i).Value)
-                            Case SqlDbType.Binary
-                            Case SqlDbType.Timestamp
-                            Case SqlDbType.Char
-                            Case SqlDbType.Image
-                            Case SqlDbType.Real
-                            Case SqlDbType.SmallDateTime
-                            Case SqlDbType.SmallMoney
-                            Case SqlDbType.TinyInt
-                            Case SqlDbType.UniqueIdentifier
-                            Case SqlDbType.VarBinary
+                            Case SqlDbType.Binary : .Value = Parms(i).Value
+                            Case SqlDbType.Timestamp : .Value = Parms(i).Value
+                            Case SqlDbType.Char : .Value = Parms(i).Value
+                            Case SqlDbType.Image : .Value = Parms(i).Value
+                            Case SqlDbType.Real : .Value = Parms(i).Value
+                            Case SqlDbType.SmallDateTime : .Value = Parms(i).Value
+                            Case SqlDbType.SmallMoney : .Value = Parms(i).Value
+                            Case SqlDbType.TinyInt : .Value = Parms(i).Value
+                            Case SqlDbType.UniqueIdentifier : .Value = Parms(i).Value
+                            Case SqlDbType.VarBinary : .Value = Parms(i).Value
                         End Select
                     End With
                     cmdW.Parameters.Add(parm1W)

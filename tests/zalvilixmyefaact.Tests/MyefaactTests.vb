@@ -112,4 +112,15 @@ Public Class MyefaactTests
         Assert.True(Moved.IsDirty)
     End Sub
 
+    <Fact>
+    Public Sub ClonedSupportQueueKeepsItsRows()
+        Dim Queue As New tblSupportQueue
+        Dim Item As tblSupportQueueItem = Queue.NewItem()
+        Item.queueid = 7
+        Queue.Add(Item)
+        Dim Copy As tblSupportQueue = Queue.Clone()
+        Assert.Equal(1, CType(Copy.GetDataTable, System.Data.DataTable).Rows.Count)
+        Assert.Equal(7, Copy(7).queueid)
+    End Sub
+
 End Class
