@@ -49,8 +49,8 @@ Public Class clstbleFAACTWebUpdate_row
             pm.SqlValue = VersionId
             cm.Parameters.Add(pm)
             ' No CommandTimeout is set, so the SqlCommand default applies.
-            cm.CommandText = "tbleFAACTAgentUpdate_GET"
-            cm.CommandType = CommandType.StoredProcedure
+            cm.CommandText = "SELECT * FROM tbleFAACTWebUpdate WHERE VersionId = @VersionId"
+            cm.CommandType = CommandType.Text
 
             dr = cm.ExecuteReader
 
@@ -201,8 +201,8 @@ Public Class clstbleFAACTWebUpdate_row
             pm.SqlValue = proReleased
             cm.Parameters.Add(pm)
             cm.CommandTimeout = 120 'seconds
-            cm.CommandText = "tbleFAACTAgentUpdate_INS"
-            cm.CommandType = CommandType.StoredProcedure
+            cm.CommandText = "INSERT INTO tbleFAACTWebUpdate (Version, VersionMajor, VersionMinor1, VersionMinor2, VersionMinor3, Released) VALUES (@Version, @VersionMajor, @VersionMinor1, @VersionMinor2, @VersionMinor3, @Released)"
+            cm.CommandType = CommandType.Text
             cm.ExecuteNonQuery()
 
             Exit Sub
