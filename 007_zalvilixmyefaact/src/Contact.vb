@@ -46,24 +46,23 @@ Public Class Contact
                         .ParameterName = Parms(I).Name
                         .SqlDbType = Parms(I).DataType
                         Select Case Parms(I).DataType
-                            ' BigInt goes through CInt, so a value outside the Int32 range throws
-                            ' OverflowException and ends the load.
-                            Case SqlDbType.BigInt, SqlDbType.Int, SqlDbType.SmallInt : .Value = CInt(Parms(I).Value)
+                            Case SqlDbType.BigInt : .Value = CLng(Parms(I).Value)
+                            Case SqlDbType.Int, SqlDbType.SmallInt : .Value = CInt(Parms(I).Value)
                             Case SqlDbType.Bit : .Value = CBool(Parms(I).Value)
                             Case SqlDbType.Date, SqlDbType.DateTime, SqlDbType.DateTime2 : .Value = CDate(Parms(I).Value)
-                            Case SqlDbType.Decimal, SqlDbType.Float, SqlDbType.Money : .Value = CDbl(Parms(I).Value)
+                            Case SqlDbType.Decimal, SqlDbType.Money : .Value = CDec(Parms(I).Value)
+                            Case SqlDbType.Float : .Value = CDbl(Parms(I).Value)
                             Case SqlDbType.NChar, SqlDbType.NText, SqlDbType.NVarChar, SqlDbType.Text, SqlDbType.VarChar : .Value = Parms(I).Value
-                            ' These types get a name and type but no Value.
-                            Case SqlDbType.Binary
-                            Case SqlDbType.Char
-                            Case SqlDbType.Image
-                            Case SqlDbType.Real
-                            Case SqlDbType.UniqueIdentifier
-                            Case SqlDbType.SmallDateTime
-                            Case SqlDbType.SmallMoney
-                            Case SqlDbType.Timestamp
-                            Case SqlDbType.TinyInt
-                            Case SqlDbType.VarBinary
+                            Case SqlDbType.Binary : .Value = Parms(I).Value
+                            Case SqlDbType.Char : .Value = Parms(I).Value
+                            Case SqlDbType.Image : .Value = Parms(I).Value
+                            Case SqlDbType.Real : .Value = Parms(I).Value
+                            Case SqlDbType.UniqueIdentifier : .Value = Parms(I).Value
+                            Case SqlDbType.SmallDateTime : .Value = Parms(I).Value
+                            Case SqlDbType.SmallMoney : .Value = Parms(I).Value
+                            Case SqlDbType.Timestamp : .Value = Parms(I).Value
+                            Case SqlDbType.TinyInt : .Value = Parms(I).Value
+                            Case SqlDbType.VarBinary : .Value = Parms(I).Value
                         End Select
                     End With
                     cmd1.Parameters.Add(Parm)
@@ -73,21 +72,23 @@ Public Class Contact
                         .ParameterName = Parms(I).Name
                         .SqlDbType = Parms(I).DataType
                         Select Case Parms(I).DataType
-                            Case SqlDbType.BigInt, SqlDbType.Int, SqlDbType.SmallInt : .Value = CInt(Parms(I).Value)
+                            Case SqlDbType.BigInt : .Value = CLng(Parms(I).Value)
+                            Case SqlDbType.Int, SqlDbType.SmallInt : .Value = CInt(Parms(I).Value)
                             Case SqlDbType.Bit : .Value = CBool(Parms(I).Value)
                             Case SqlDbType.Date, SqlDbType.DateTime, SqlDbType.DateTime2 : .Value = CDate(Parms(I).Value)
-                            Case SqlDbType.Decimal, SqlDbType.Float, SqlDbType.Money : .Value = CDbl(Parms(I).Value)
+                            Case SqlDbType.Decimal, SqlDbType.Money : .Value = CDec(Parms(I).Value)
+                            Case SqlDbType.Float : .Value = CDbl(Parms(I).Value)
                             Case SqlDbType.NChar, SqlDbType.NText, SqlDbType.NVarChar, SqlDbType.Text, SqlDbType.VarChar : .Value = Parms(I).Value
-                            Case SqlDbType.Binary
-                            Case SqlDbType.Char
-                            Case SqlDbType.Image
-                            Case SqlDbType.Real
-                            Case SqlDbType.UniqueIdentifier
-                            Case SqlDbType.SmallDateTime
-                            Case SqlDbType.SmallMoney
-                            Case SqlDbType.Timestamp
-                            Case SqlDbType.TinyInt
-                            Case SqlDbType.VarBinary
+                            Case SqlDbType.Binary : .Value = Parms(I).Value
+                            Case SqlDbType.Char : .Value = Parms(I).Value
+                            Case SqlDbType.Image : .Value = Parms(I).Value
+                            Case SqlDbType.Real : .Value = Parms(I).Value
+                            Case SqlDbType.UniqueIdentifier : .Value = Parms(I).Value
+                            Case SqlDbType.SmallDateTime : .Value = Parms(I).Value
+                            Case SqlDbType.SmallMoney : .Value = Parms(I).Value
+                            Case SqlDbType.Timestamp : .Value = Parms(I).Value
+                            Case SqlDbType.TinyInt : .Value = Parms(I).Value
+                            Case SqlDbType.VarBinary : .Value = Parms(I).Value
                         End Select
                     End With
                     cmd2.Parameters.Add(Parm2)
@@ -469,21 +470,23 @@ Public Class ContactSecurableItems
                         .ParameterName = Parms(I).Name
                         .SqlDbType = Parms(I).DataType
                         Select Case Parms(I).DataType
-                            Case SqlDbType.BigInt, SqlDbType.Int, SqlDbType.SmallInt : .Value = CInt(Parms(I).Value)
+                            Case SqlDbType.BigInt : .Value = CLng(Parms(I).Value)
+                            Case SqlDbType.Int, SqlDbType.SmallInt : .Value = CInt(Parms(I).Value)
                             Case SqlDbType.Bit : .Value = CBool(Parms(I).Value)
                             Case SqlDbType.Date, SqlDbType.DateTime, SqlDbType.DateTime2 : .Value = CDate(Parms(I).Value)
-                            Case SqlDbType.Decimal, SqlDbType.Float, SqlDbType.Money : .Value = CDbl(Parms(I).Value)
+                            Case SqlDbType.Decimal, SqlDbType.Money : .Value = CDec(Parms(I).Value)
+                            Case SqlDbType.Float : .Value = CDbl(Parms(I).Value)
                             Case SqlDbType.NChar, SqlDbType.NText, SqlDbType.NVarChar, SqlDbType.Text, SqlDbType.VarChar : .Value = Parms(I).Value
-                            Case SqlDbType.Binary
-                            Case SqlDbType.Char
-                            Case SqlDbType.Image
-                            Case SqlDbType.Real
-                            Case SqlDbType.UniqueIdentifier
-                            Case SqlDbType.SmallDateTime
-                            Case SqlDbType.SmallMoney
-                            Case SqlDbType.Timestamp
-                            Case SqlDbType.TinyInt
-                            Case SqlDbType.VarBinary
+                            Case SqlDbType.Binary : .Value = Parms(I).Value
+                            Case SqlDbType.Char : .Value = Parms(I).Value
+                            Case SqlDbType.Image : .Value = Parms(I).Value
+                            Case SqlDbType.Real : .Value = Parms(I).Value
+                            Case SqlDbType.UniqueIdentifier : .Value = Parms(I).Value
+                            Case SqlDbType.SmallDateTime : .Value = Parms(I).Value
+                            Case SqlDbType.SmallMoney : .Value = Parms(I).Value
+                            Case SqlDbType.Timestamp : .Value = Parms(I).Value
+                            Case SqlDbType.TinyInt : .Value = Parms(I).Value
+                            Case SqlDbType.VarBinary : .Value = Parms(I).Value
                         End Select
                     End With
                     cmd1.Parameters.Add(Parm)
@@ -493,21 +496,23 @@ Public Class ContactSecurableItems
                         .ParameterName = Parms(I).Name
                         .SqlDbType = Parms(I).DataType
                         Select Case Parms(I).DataType
-                            Case SqlDbType.BigInt, SqlDbType.Int, SqlDbType.SmallInt : .Value = CInt(Parms(I).Value)
+                            Case SqlDbType.BigInt : .Value = CLng(Parms(I).Value)
+                            Case SqlDbType.Int, SqlDbType.SmallInt : .Value = CInt(Parms(I).Value)
                             Case SqlDbType.Bit : .Value = CBool(Parms(I).Value)
                             Case SqlDbType.Date, SqlDbType.DateTime, SqlDbType.DateTime2 : .Value = CDate(Parms(I).Value)
-                            Case SqlDbType.Decimal, SqlDbType.Float, SqlDbType.Money : .Value = CDbl(Parms(I).Value)
+                            Case SqlDbType.Decimal, SqlDbType.Money : .Value = CDec(Parms(I).Value)
+                            Case SqlDbType.Float : .Value = CDbl(Parms(I).Value)
                             Case SqlDbType.NChar, SqlDbType.NText, SqlDbType.NVarChar, SqlDbType.Text, SqlDbType.VarChar : .Value = Parms(I).Value
-                            Case SqlDbType.Binary
-                            Case SqlDbType.Char
-                            Case SqlDbType.Image
-                            Case SqlDbType.Real
-                            Case SqlDbType.UniqueIdentifier
-                            Case SqlDbType.SmallDateTime
-                            Case SqlDbType.SmallMoney
-                            Case SqlDbType.Timestamp
-                            Case SqlDbType.TinyInt
-                            Case SqlDbType.VarBinary
+                            Case SqlDbType.Binary : .Value = Parms(I).Value
+                            Case SqlDbType.Char : .Value = Parms(I).Value
+                            Case SqlDbType.Image : .Value = Parms(I).Value
+                            Case SqlDbType.Real : .Value = Parms(I).Value
+                            Case SqlDbType.UniqueIdentifier : .Value = Parms(I).Value
+                            Case SqlDbType.SmallDateTime : .Value = Parms(I).Value
+                            Case SqlDbType.SmallMoney : .Value = Parms(I).Value
+                            Case SqlDbType.Timestamp : .Value = Parms(I).Value
+                            Case SqlDbType.TinyInt : .Value = Parms(I).Value
+                            Case SqlDbType.VarBinary : .Value = Parms(I).Value
                         End Select
                     End With
                     cmd2.Parameters.Add(Parm2)
