@@ -45,31 +45,36 @@ Public Class data
               ' Values arrive as strings. The VB conversions below use the current culture, and
               ' a value that cannot be converted throws before anything runs.
               Select Case Parms.Item(nParm).DataType
-                Case SqlDbType.BigInt, SqlDbType.Int, SqlDbType.SmallInt
-                  ' BigInt also goes through CInt, so its value must fit in the Int32 range or
-                  ' an OverflowException is reported. CInt rounds fractions to even: "2.5" gives
-                  ' 2 and "3.5" gives 4.
+                Case SqlDbType.BigInt
+                  .Value = CLng(Parms.Item(nParm).Value)
+                Case SqlDbType.Int, SqlDbType.SmallInt
                   .Value = CInt(Parms.Item(nParm).Value)
                 Case SqlDbType.Binary
                 Case SqlDbType.Bit
                   .Value = CBool(Parms.Item(nParm).Value)
                 Case SqlDbType.Char
+                  .Value = Parms.Item(nParm).Value
                 Case SqlDbType.DateTime, SqlDbType.Date, SqlDbType.DateTime2
                   ' Date strings are parsed with the current culture's format.
                   .Value = CDate(Parms.Item(nParm).Value)
-                Case SqlDbType.Decimal, SqlDbType.Float, SqlDbType.Money
-                  ' Decimal and Money go through Double, so they keep only double precision.
+                Case SqlDbType.Decimal, SqlDbType.Money
+                  .Value = CDec(Parms.Item(nParm).Value)
+                Case SqlDbType.Float
                   .Value = CDbl(Parms.Item(nParm).Value)
                 Case SqlDbType.Image
                 Case SqlDbType.NChar, SqlDbType.NText, SqlDbType.NVarChar
                   .Value = Parms.Item(nParm).Value
                 Case SqlDbType.Real
+                  .Value = Parms.Item(nParm).Value
                 Case SqlDbType.SmallDateTime
+                  .Value = Parms.Item(nParm).Value
                 Case SqlDbType.SmallMoney
+                  .Value = Parms.Item(nParm).Value
                 Case SqlDbType.Text
                   .Value = Parms.Item(nParm).Value
                 Case SqlDbType.Timestamp
                 Case SqlDbType.TinyInt
+                  .Value = Parms.Item(nParm).Value
                 Case SqlDbType.VarBinary
                 Case SqlDbType.VarChar
                   .Value = Parms.Item(nParm).Value
@@ -146,26 +151,35 @@ Public Class data
               .Value = DBNull.Value
             Else
               Select Case Parms.Item(nParm).DataType
-                Case SqlDbType.BigInt, SqlDbType.Int, SqlDbType.SmallInt
+                Case SqlDbType.BigInt
+                  .Value = CLng(Parms.Item(nParm).Value)
+                Case SqlDbType.Int, SqlDbType.SmallInt
                   .Value = CInt(Parms.Item(nParm).Value)
                 Case SqlDbType.Binary
                 Case SqlDbType.Bit
                   .Value = CBool(Parms.Item(nParm).Value)
                 Case SqlDbType.Char
+                  .Value = Parms.Item(nParm).Value
                 Case SqlDbType.DateTime, SqlDbType.Date, SqlDbType.DateTime2
                   .Value = CDate(Parms.Item(nParm).Value)
-                Case SqlDbType.Decimal, SqlDbType.Float, SqlDbType.Money
+                Case SqlDbType.Decimal, SqlDbType.Money
+                  .Value = CDec(Parms.Item(nParm).Value)
+                Case SqlDbType.Float
                   .Value = CDbl(Parms.Item(nParm).Value)
                 Case SqlDbType.Image
                 Case SqlDbType.NChar, SqlDbType.NText, SqlDbType.NVarChar
                   .Value = Parms.Item(nParm).Value
                 Case SqlDbType.Real
+                  .Value = Parms.Item(nParm).Value
                 Case SqlDbType.SmallDateTime
+                  .Value = Parms.Item(nParm).Value
                 Case SqlDbType.SmallMoney
+                  .Value = Parms.Item(nParm).Value
                 Case SqlDbType.Text
                   .Value = Parms.Item(nParm).Value
                 Case SqlDbType.Timestamp
                 Case SqlDbType.TinyInt
+                  .Value = Parms.Item(nParm).Value
                 Case SqlDbType.VarBinary
                 Case SqlDbType.VarChar
                   .Value = Parms.Item(nParm).Value
@@ -241,26 +255,35 @@ Public Class data
               .Value = DBNull.Value
             Else
               Select Case Parms.Item(nParm).DataType
-                Case SqlDbType.BigInt, SqlDbType.Int, SqlDbType.SmallInt
+                Case SqlDbType.BigInt
+                  .Value = CLng(Parms.Item(nParm).Value)
+                Case SqlDbType.Int, SqlDbType.SmallInt
                   .Value = CInt(Parms.Item(nParm).Value)
                 Case SqlDbType.Binary
                 Case SqlDbType.Bit
                   .Value = CBool(Parms.Item(nParm).Value)
                 Case SqlDbType.Char
+                  .Value = Parms.Item(nParm).Value
                 Case SqlDbType.DateTime, SqlDbType.Date, SqlDbType.DateTime2
                   .Value = CDate(Parms.Item(nParm).Value)
-                Case SqlDbType.Decimal, SqlDbType.Float, SqlDbType.Money
+                Case SqlDbType.Decimal, SqlDbType.Money
+                  .Value = CDec(Parms.Item(nParm).Value)
+                Case SqlDbType.Float
                   .Value = CDbl(Parms.Item(nParm).Value)
                 Case SqlDbType.Image
                 Case SqlDbType.NChar, SqlDbType.NText, SqlDbType.NVarChar
                   .Value = Parms.Item(nParm).Value
                 Case SqlDbType.Real
+                  .Value = Parms.Item(nParm).Value
                 Case SqlDbType.SmallDateTime
+                  .Value = Parms.Item(nParm).Value
                 Case SqlDbType.SmallMoney
+                  .Value = Parms.Item(nParm).Value
                 Case SqlDbType.Text
                   .Value = Parms.Item(nParm).Value
                 Case SqlDbType.Timestamp
                 Case SqlDbType.TinyInt
+                  .Value = Parms.Item(nParm).Value
                 Case SqlDbType.VarBinary
                 Case SqlDbType.VarChar
                   .Value = Parms.Item(nParm).Value
@@ -317,26 +340,35 @@ Public Class data
               .Value = DBNull.Value
             Else
               Select Case Parms.Item(nParm).DataType
-                Case SqlDbType.BigInt, SqlDbType.Int, SqlDbType.SmallInt
+                Case SqlDbType.BigInt
+                  .Value = CLng(Parms.Item(nParm).Value)
+                Case SqlDbType.Int, SqlDbType.SmallInt
                   .Value = CInt(Parms.Item(nParm).Value)
                 Case SqlDbType.Binary
                 Case SqlDbType.Bit
                   .Value = CBool(Parms.Item(nParm).Value)
                 Case SqlDbType.Char
+                  .Value = Parms.Item(nParm).Value
                 Case SqlDbType.DateTime, SqlDbType.Date, SqlDbType.DateTime2
                   .Value = CDate(Parms.Item(nParm).Value)
-                Case SqlDbType.Decimal, SqlDbType.Float, SqlDbType.Money
+                Case SqlDbType.Decimal, SqlDbType.Money
+                  .Value = CDec(Parms.Item(nParm).Value)
+                Case SqlDbType.Float
                   .Value = CDbl(Parms.Item(nParm).Value)
                 Case SqlDbType.Image
                 Case SqlDbType.NChar, SqlDbType.NText, SqlDbType.NVarChar
                   .Value = Parms.Item(nParm).Value
                 Case SqlDbType.Real
+                  .Value = Parms.Item(nParm).Value
                 Case SqlDbType.SmallDateTime
+                  .Value = Parms.Item(nParm).Value
                 Case SqlDbType.SmallMoney
+                  .Value = Parms.Item(nParm).Value
                 Case SqlDbType.Text
                   .Value = Parms.Item(nParm).Value
                 Case SqlDbType.Timestamp
                 Case SqlDbType.TinyInt
+                  .Value = Parms.Item(nParm).Value
                 Case SqlDbType.VarBinary
                 Case SqlDbType.VarChar
                   .Value = Parms.Item(nParm).Value
