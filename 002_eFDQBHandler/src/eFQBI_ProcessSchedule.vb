@@ -65,7 +65,10 @@ Public Class eFQBI_ProcessSchedule
 
             'Set up the message set
             QBInterface.SetUpRequest()
-            If QBInterface.QBConnectError Then Throw Exception
+            If QBInterface.QBConnectError Then
+                Exception = New Exception(QBInterface.ListException.Message)
+                Throw Exception
+            End If
 
 
             ' A GL-only sync skips the session row and every transaction query. Only the
