@@ -175,6 +175,40 @@ Public Class QBHandlerTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub SendHoursSplitsOneTimeIDIntoWorkDocAndRemainingHours()
+        Dim data As New DataSet
+        Dim hours = HoursTable(data, "ef_qbi_sendhours_get")
+        hours.Rows.Add("Dana Ortiz", Lid(40), "Standard", 8D, 2D, Lid(70), Lid(50), Lid(3), "0", "na", 601, Lid(31), Lid(60), NoClass, DBNull.Value, 1, #11/18/2026#, "Site visit report")
+        hours.Rows.Add("Dana Ortiz", Lid(40), "Standard", 8D, 0D, Lid(70), Lid(50), Lid(3), "0", "na", 601, Lid(31), Lid(60), NoClass, DBNull.Value, 1, #11/18/2026#, DBNull.Value)
+        Using qb As New QBTestCompany(), service As New DataStandIn(data)
+            Dim send As New eFQBI_SendHours
+            send.QBRequests(Reader("ef_qbi_sendhours_get"), #11/16/2026#, #11/22/2026#)
+
+            Assert.Null(send.ActionCancelled)
+            Assert.Equal({"PT2H0M0S", "PT6H0M0S"}, qb.Entries("TimeTracking").Where(Function(e) e.Element("TxnDate").Value = "2026-11-18").Select(Function(e) e.Element("Duration").Value))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SendHoursSendsRowsWithoutAClass()
+        Dim data As New DataSet
+        Dim hours = HoursTable(data, "ef_qbi_sendhours_get")
+        AddHours(hours, 40, "Dana Ortiz", 7.75D, Lid(31), #11/16/2026#)
+        AddHours(hours, 41, "Lee Chen", 6.5D, Lid(33), #11/10/2026#, Tid(102), "1")
+        For Each row As DataRow In hours.Rows
+            row("ClassListID") = DBNull.Value
+        Next
+        Using qb As New QBTestCompany(), service As New DataStandIn(data)
+            Dim send As New eFQBI_SendHours
+            send.QBRequests(Reader("ef_qbi_sendhours_get"), #11/9/2026#, #11/22/2026#)
+
+            Assert.Null(send.ActionCancelled)
+            Dim added = qb.Entries("TimeTracking").Single(Function(e) e.Element("TxnDate").Value = "2026-11-16")
+            Assert.Equal({added.Element("TxnID").Value, Tid(102)}, CallsTo(service, "ef_qbi_sendhours_upd").Select(Function(p) p("TxnId")))
+        End Using
+    End Sub
+
     ''' <summary>Expense rows as ef_qbi_sendexpenses_get gives them: one travel-type-1 row of Dana Ortiz a call.</summary>
     Private Shared Function ExpenseTable(data As DataSet) As DataTable
         Return DataStandIn.Table(data, "ef_qbi_sendexpenses_get", "ExpenseGroupID", GetType(Integer), "EmployeeName", GetType(String),
@@ -222,40 +256,6 @@ Public Class QBHandlerTests
             Assert.Equal({"120.00", "50.00", "-50.00"}, bill.Descendants("Amount").Select(Function(a) a.Value))
             Dim charge = qb.Entries("CreditCardCharge").Single(Function(e) e.Element("RefNumber")?.Value = "104")
             Assert.Equal("50.00", charge.Element("ExpenseLineRet").Element("Amount").Value)
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub SendHoursSplitsOneTimeIDIntoWorkDocAndRemainingHours()
-        Dim data As New DataSet
-        Dim hours = HoursTable(data, "ef_qbi_sendhours_get")
-        hours.Rows.Add("Dana Ortiz", Lid(40), "Standard", 8D, 2D, Lid(70), Lid(50), Lid(3), "0", "na", 601, Lid(31), Lid(60), NoClass, DBNull.Value, 1, #11/18/2026#, "Site visit report")
-        hours.Rows.Add("Dana Ortiz", Lid(40), "Standard", 8D, 0D, Lid(70), Lid(50), Lid(3), "0", "na", 601, Lid(31), Lid(60), NoClass, DBNull.Value, 1, #11/18/2026#, DBNull.Value)
-        Using qb As New QBTestCompany(), service As New DataStandIn(data)
-            Dim send As New eFQBI_SendHours
-            send.QBRequests(Reader("ef_qbi_sendhours_get"), #11/16/2026#, #11/22/2026#)
-
-            Assert.Null(send.ActionCancelled)
-            Assert.Equal({"PT2H0M0S", "PT6H0M0S"}, qb.Entries("TimeTracking").Where(Function(e) e.Element("TxnDate").Value = "2026-11-18").Select(Function(e) e.Element("Duration").Value))
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub SendHoursSendsRowsWithoutAClass()
-        Dim data As New DataSet
-        Dim hours = HoursTable(data, "ef_qbi_sendhours_get")
-        AddHours(hours, 40, "Dana Ortiz", 7.75D, Lid(31), #11/16/2026#)
-        AddHours(hours, 41, "Lee Chen", 6.5D, Lid(33), #11/10/2026#, Tid(102), "1")
-        For Each row As DataRow In hours.Rows
-            row("ClassListID") = DBNull.Value
-        Next
-        Using qb As New QBTestCompany(), service As New DataStandIn(data)
-            Dim send As New eFQBI_SendHours
-            send.QBRequests(Reader("ef_qbi_sendhours_get"), #11/9/2026#, #11/22/2026#)
-
-            Assert.Null(send.ActionCancelled)
-            Dim added = qb.Entries("TimeTracking").Single(Function(e) e.Element("TxnDate").Value = "2026-11-16")
-            Assert.Equal({added.Element("TxnID").Value, Tid(102)}, CallsTo(service, "ef_qbi_sendhours_upd").Select(Function(p) p("TxnId")))
         End Using
     End Sub
 
