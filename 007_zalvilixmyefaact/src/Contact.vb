@@ -52,17 +52,7 @@ Public Class Contact
                             Case SqlDbType.Date, SqlDbType.DateTime, SqlDbType.DateTime2 : .Value = CDate(Parms(I).Value)
                             Case SqlDbType.Decimal, SqlDbType.Money : .Value = CDec(Parms(I).Value)
                             Case SqlDbType.Float : .Value = CDbl(Parms(I).Value)
-                            Case SqlDbType.NChar, SqlDbType.NText, SqlDbType.NVarChar, SqlDbType.Text, SqlDbType.VarChar : .Value = Parms(I).Value
-                            Case SqlDbType.Binary : .Value = Parms(I).Value
-                            Case SqlDbType.Char : .Value = Parms(I).Value
-                            Case SqlDbType.Image : .Value = Parms(I).Value
-                            Case SqlDbType.Real : .Value = Parms(I).Value
-                            Case SqlDbType.UniqueIdentifier : .Value = Parms(I).Value
-                            Case SqlDbType.SmallDateTime : .Value = Parms(I).Value
-                            Case SqlDbType.SmallMoney : .Value = Parms(I).Value
-                            Case SqlDbType.Timestamp : .Value = Parms(I).Value
-                            Case SqlDbType.TinyInt : .Value = Parms(I).Value
-                            Case SqlDbType.VarBinary : .Value = Parms(I).Value
+                            Case SqlDbType.NChar, SqlDbType.NText, SqlDbType.NVarChar, SqlDbType.Text, SqlDbType.VarChar, SqlDbType.Binary, SqlDbType.Char, SqlDbType.Image, SqlDbType.Real, SqlDbType.UniqueIdentifier, SqlDbType.SmallDateTime, SqlDbType.SmallMoney, SqlDbType.Timestamp, SqlDbType.TinyInt, SqlDbType.VarBinary : .Value = Parms(I).Value
                         End Select
                     End With
                     cmd1.Parameters.Add(Parm)
@@ -78,17 +68,7 @@ Public Class Contact
                             Case SqlDbType.Date, SqlDbType.DateTime, SqlDbType.DateTime2 : .Value = CDate(Parms(I).Value)
                             Case SqlDbType.Decimal, SqlDbType.Money : .Value = CDec(Parms(I).Value)
                             Case SqlDbType.Float : .Value = CDbl(Parms(I).Value)
-                            Case SqlDbType.NChar, SqlDbType.NText, SqlDbType.NVarChar, SqlDbType.Text, SqlDbType.VarChar : .Value = Parms(I).Value
-                            Case SqlDbType.Binary : .Value = Parms(I).Value
-                            Case SqlDbType.Char : .Value = Parms(I).Value
-                            Case SqlDbType.Image : .Value = Parms(I).Value
-                            Case SqlDbType.Real : .Value = Parms(I).Value
-                            Case SqlDbType.UniqueIdentifier : .Value = Parms(I).Value
-                            Case SqlDbType.SmallDateTime : .Value = Parms(I).Value
-                            Case SqlDbType.SmallMoney : .Value = Parms(I).Value
-                            Case SqlDbType.Timestamp : .Value = Parms(I).Value
-                            Case SqlDbType.TinyInt : .Value = Parms(I).Value
-                            Case SqlDbType.VarBinary : .Value = Parms(I).Value
+                            Case SqlDbType.NChar, SqlDbType.NText, SqlDbType.NVarChar, SqlDbType.Text, SqlDbType.VarChar, SqlDbType.Binary, SqlDbType.Char, SqlDbType.Image, SqlDbType.Real, SqlDbType.UniqueIdentifier, SqlDbType.SmallDateTime, SqlDbType.SmallMoney, SqlDbType.Timestamp, SqlDbType.TinyInt, SqlDbType.VarBinary : .Value = Parms(I).Value
                         End Select
                     End With
                     cmd2.Parameters.Add(Parm2)
@@ -476,17 +456,7 @@ Public Class ContactSecurableItems
                             Case SqlDbType.Date, SqlDbType.DateTime, SqlDbType.DateTime2 : .Value = CDate(Parms(I).Value)
                             Case SqlDbType.Decimal, SqlDbType.Money : .Value = CDec(Parms(I).Value)
                             Case SqlDbType.Float : .Value = CDbl(Parms(I).Value)
-                            Case SqlDbType.NChar, SqlDbType.NText, SqlDbType.NVarChar, SqlDbType.Text, SqlDbType.VarChar : .Value = Parms(I).Value
-                            Case SqlDbType.Binary : .Value = Parms(I).Value
-                            Case SqlDbType.Char : .Value = Parms(I).Value
-                            Case SqlDbType.Image : .Value = Parms(I).Value
-                            Case SqlDbType.Real : .Value = Parms(I).Value
-                            Case SqlDbType.UniqueIdentifier : .Value = Parms(I).Value
-                            Case SqlDbType.SmallDateTime : .Value = Parms(I).Value
-                            Case SqlDbType.SmallMoney : .Value = Parms(I).Value
-                            Case SqlDbType.Timestamp : .Value = Parms(I).Value
-                            Case SqlDbType.TinyInt : .Value = Parms(I).Value
-                            Case SqlDbType.VarBinary : .Value = Parms(I).Value
+                            Case SqlDbType.NChar, SqlDbType.NText, SqlDbType.NVarChar, SqlDbType.Text, SqlDbType.VarChar, SqlDbType.Binary, SqlDbType.Char, SqlDbType.Image, SqlDbType.Real, SqlDbType.UniqueIdentifier, SqlDbType.SmallDateTime, SqlDbType.SmallMoney, SqlDbType.Timestamp, SqlDbType.TinyInt, SqlDbType.VarBinary : .Value = Parms(I).Value
                         End Select
                     End With
                     cmd1.Parameters.Add(Parm)
@@ -502,17 +472,7 @@ Public Class ContactSecurableItems
                             Case SqlDbType.Date, SqlDbType.DateTime, SqlDbType.DateTime2 : .Value = CDate(Parms(I).Value)
                             Case SqlDbType.Decimal, SqlDbType.Money : .Value = CDec(Parms(I).Value)
                             Case SqlDbType.Float : .Value = CDbl(Parms(I).Value)
-                            Case SqlDbType.NChar, SqlDbType.NText, SqlDbType.NVarChar, SqlDbType.Text, SqlDbType.VarChar : .Value = Parms(I).Value
-                            Case SqlDbType.Binary : .Value = Parms(I).Value
-                            Case SqlDbType.Char : .Value = Parms(I).Value
-                            Case SqlDbType.Image : .Value = Parms(I).Value
-                            Case SqlDbType.Real : .Value = Parms(I).Value
-                            Case SqlDbType.UniqueIdentifier : .Value = Parms(I).Value
-                            Case SqlDbType.SmallDateTime : .Value = Parms(I).Value
-                            Case SqlDbType.SmallMoney : .Value = Parms(I).Value
-                            Case SqlDbType.Timestamp : .Value = Parms(I).Value
-                            Case SqlDbType.TinyInt : .Value = Parms(I).Value
-                            Case SqlDbType.VarBinary : .Value = Parms(I).Value
+                            Case SqlDbType.NChar, SqlDbType.NText, SqlDbType.NVarChar, SqlDbType.Text, SqlDbType.VarChar, SqlDbType.Binary, SqlDbType.Char, SqlDbType.Image, SqlDbType.Real, SqlDbType.UniqueIdentifier, SqlDbType.SmallDateTime, SqlDbType.SmallMoney, SqlDbType.Timestamp, SqlDbType.TinyInt, SqlDbType.VarBinary : .Value = Parms(I).Value
                         End Select
                     End With
                     cmd2.Parameters.Add(Parm2)

@@ -225,18 +225,8 @@ Public Class clstblCustomer
                                 .Value = CType(Parms(index).Value, [Decimal])
                             Case SqlDbType.Float
                                 .Value = CType(Parms(index).Value, [Double])
-                            Case SqlDbType.NChar, SqlDbType.NText, SqlDbType.NVarChar, SqlDbType.Text, SqlDbType.VarChar
+                            Case SqlDbType.NChar, SqlDbType.NText, SqlDbType.NVarChar, SqlDbType.Text, SqlDbType.VarChar, SqlDbType.Binary, SqlDbType.Char, SqlDbType.Image, SqlDbType.Real, SqlDbType.UniqueIdentifier, SqlDbType.SmallDateTime, SqlDbType.SmallMoney, SqlDbType.Timestamp, SqlDbType.TinyInt, SqlDbType.VarBinary
                                 .Value = Parms(index).Value
-                            Case SqlDbType.Binary : .Value = Parms(index).Value
-                            Case SqlDbType.Char : .Value = Parms(index).Value
-                            Case SqlDbType.Image : .Value = Parms(index).Value
-                            Case SqlDbType.Real : .Value = Parms(index).Value
-                            Case SqlDbType.UniqueIdentifier : .Value = Parms(index).Value
-                            Case SqlDbType.SmallDateTime : .Value = Parms(index).Value
-                            Case SqlDbType.SmallMoney : .Value = Parms(index).Value
-                            Case SqlDbType.Timestamp : .Value = Parms(index).Value
-                            Case SqlDbType.TinyInt : .Value = Parms(index).Value
-                            Case SqlDbType.VarBinary : .Value = Parms(index).Value
                         End Select
                     End With
                     SenderSQLCommand.Parameters.Add(sqlParameter)
@@ -263,18 +253,8 @@ Public Class clstblCustomer
                                 .Value = CType(Parms(index).Value, [Decimal])
                             Case SqlDbType.Float
                                 .Value = CType(Parms(index).Value, [Double])
-                            Case SqlDbType.NChar, SqlDbType.NText, SqlDbType.NVarChar, SqlDbType.Text, SqlDbType.VarChar
+                            Case SqlDbType.NChar, SqlDbType.NText, SqlDbType.NVarChar, SqlDbType.Text, SqlDbType.VarChar, SqlDbType.Binary, SqlDbType.Char, SqlDbType.Image, SqlDbType.Real, SqlDbType.UniqueIdentifier, SqlDbType.SmallDateTime, SqlDbType.SmallMoney, SqlDbType.Timestamp, SqlDbType.TinyInt, SqlDbType.VarBinary
                                 .Value = Parms(index).Value
-                            Case SqlDbType.Binary : .Value = Parms(index).Value
-                            Case SqlDbType.Char : .Value = Parms(index).Value
-                            Case SqlDbType.Image : .Value = Parms(index).Value
-                            Case SqlDbType.Real : .Value = Parms(index).Value
-                            Case SqlDbType.UniqueIdentifier : .Value = Parms(index).Value
-                            Case SqlDbType.SmallDateTime : .Value = Parms(index).Value
-                            Case SqlDbType.SmallMoney : .Value = Parms(index).Value
-                            Case SqlDbType.Timestamp : .Value = Parms(index).Value
-                            Case SqlDbType.TinyInt : .Value = Parms(index).Value
-                            Case SqlDbType.VarBinary : .Value = Parms(index).Value
                         End Select
                     End With
                     SenderSQLCommand2.Parameters.Add(sqlParameter)

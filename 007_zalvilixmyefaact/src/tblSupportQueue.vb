@@ -76,19 +76,9 @@ Public Class tblSupportQueue
                                 .Value = CDec(Parms(i).Value)
                             Case SqlDbType.Float
                                 .Value = CDbl(Parms(i).Value)
-                            Case SqlDbType.Text, SqlDbType.NText, SqlDbType.VarChar, SqlDbType.NVarChar, SqlDbType.NChar
+                            Case SqlDbType.Text, SqlDbType.NText, SqlDbType.VarChar, SqlDbType.NVarChar, SqlDbType.NChar, SqlDbType.Binary, SqlDbType.Timestamp, SqlDbType.Char, SqlDbType.Image, SqlDbType.Real, SqlDbType.SmallDateTime, SqlDbType.SmallMoney, SqlDbType.TinyInt, SqlDbType.UniqueIdentifier, SqlDbType.VarBinary
                                 .Value = Parms(i).Value
                             Case SqlDbType.Bit : .Value = CBool(Parms(i).Value)
-                            Case SqlDbType.Binary : .Value = Parms(i).Value
-                            Case SqlDbType.Timestamp : .Value = Parms(i).Value
-                            Case SqlDbType.Char : .Value = Parms(i).Value
-                            Case SqlDbType.Image : .Value = Parms(i).Value
-                            Case SqlDbType.Real : .Value = Parms(i).Value
-                            Case SqlDbType.SmallDateTime : .Value = Parms(i).Value
-                            Case SqlDbType.SmallMoney : .Value = Parms(i).Value
-                            Case SqlDbType.TinyInt : .Value = Parms(i).Value
-                            Case SqlDbType.UniqueIdentifier : .Value = Parms(i).Value
-                            Case SqlDbType.VarBinary : .Value = Parms(i).Value
                         End Select
                     End With
                     cmdR.Parameters.Add(parm1R)
@@ -107,19 +97,9 @@ Public Class tblSupportQueue
                                 .Value = CDec(Parms(i).Value)
                             Case SqlDbType.Float
                                 .Value = CDbl(Parms(i).Value)
-                            Case SqlDbType.Text, SqlDbType.NText, SqlDbType.VarChar, SqlDbType.NVarChar, SqlDbType.NChar
+                            Case SqlDbType.Text, SqlDbType.NText, SqlDbType.VarChar, SqlDbType.NVarChar, SqlDbType.NChar, SqlDbType.Binary, SqlDbType.Timestamp, SqlDbType.Char, SqlDbType.Image, SqlDbType.Real, SqlDbType.SmallDateTime, SqlDbType.SmallMoney, SqlDbType.TinyInt, SqlDbType.UniqueIdentifier, SqlDbType.VarBinary
                                 .Value = Parms(i).Value
                             Case SqlDbType.Bit : .Value = CBool(Parms(i).Value)
-                            Case SqlDbType.Binary : .Value = Parms(i).Value
-                            Case SqlDbType.Timestamp : .Value = Parms(i).Value
-                            Case SqlDbType.Char : .Value = Parms(i).Value
-                            Case SqlDbType.Image : .Value = Parms(i).Value
-                            Case SqlDbType.Real : .Value = Parms(i).Value
-                            Case SqlDbType.SmallDateTime : .Value = Parms(i).Value
-                            Case SqlDbType.SmallMoney : .Value = Parms(i).Value
-                            Case SqlDbType.TinyInt : .Value = Parms(i).Value
-                            Case SqlDbType.UniqueIdentifier : .Value = Parms(i).Value
-                            Case SqlDbType.VarBinary : .Value = Parms(i).Value
                         End Select
                     End With
                     cmdW.Parameters.Add(parm1W)
