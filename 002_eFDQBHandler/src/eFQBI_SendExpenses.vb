@@ -304,11 +304,7 @@ Public Class eFQBI_SendExpenses
                 If UnallowableExpense Then
                     ' Card total for the report, later offset on its bill or credit. For travel
                     ' types 2 and 3, eTotal already holds TotalReceipts at this point.
-                    If eTotal = -1 Then
-                        TotalCCExpenseTabEntry = Decimal.Add(TotalCCExpenseTabEntry, ExpAmount)
-                    Else
-                        TotalCCExpenseTabEntry = Decimal.Add(TotalCCExpenseTabEntry, eTotal)
-                    End If
+                    TotalCCExpenseTabEntry = Decimal.Add(TotalCCExpenseTabEntry, If(eTotal = -1, ExpAmount, eTotal))
                     'One expense line for the expense report for the CC Charge offset
                     If ExpAmount >= 0 Then
                         CCardAddRq = QBInterface.requestMsgSet.AppendCreditCardChargeAddRq
