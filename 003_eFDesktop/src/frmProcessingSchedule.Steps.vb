@@ -117,7 +117,6 @@ Partial Public Class frmProcessingSchedule
 
         Catch ex As Exception
             EnableForm()
-            Cursor = Cursors.Default
             Exception = ex
             SubErrHandler(Exception.Message, 0, Exception.Source, "", MessageBoxIcon.Exclamation, True, True)
         Finally
@@ -211,7 +210,6 @@ Partial Public Class frmProcessingSchedule
             EnableForm()
         Catch ex As Exception
             EnableForm()
-            Cursor = Cursors.Default
             Exception = ex
             SubErrHandler(Exception.Message, 0, Exception.Source, "", MessageBoxIcon.Exclamation, True, True)
 
@@ -280,7 +278,6 @@ Partial Public Class frmProcessingSchedule
 
         Catch ex As Exception
             EnableForm()
-            Cursor = Cursors.Default
             Exception = ex
             SubErrHandler(Exception.Message, 0, Exception.Source, "", MessageBoxIcon.Exclamation, True, True)
         End Try
