@@ -513,10 +513,11 @@ Public Class eFQBI_ProcessSchedule
                 If response.StatusCode = 1 Then
                     ' we dont have an error code to blow off, so jump out and allow an assignment or payment to be pulled.
                 Else
-                    ' Any other non-zero status shows a dialog but leaves Exception as Nothing, so
-                    ' the run carries on as if the report had succeeded.
+                    ' Any other non-zero status shows a dialog and sets Exception, so the run
+                    ' stops and the period is cancelled.
                     msg = "Error occured.  Status Code = " & response.StatusCode & ", Status Message = " & response.StatusMessage & ", Status Severity = " & response.StatusSeverity
                     MsgBox(msg, MsgBoxStyle.Exclamation, "Message from QuickBooks")
+                    Exception = New Exception(msg)
 
                 End If
 
@@ -621,20 +622,19 @@ Public Class eFQBI_ProcessSchedule
                     Dim oColDesc As IColDesc
                     Dim oColTitleList As IColTitleList
 
-                    ' These are cleared once before the row loop, not per row. A column that is
-                    ' empty on a row leaves the value from an earlier row in place.
-                    i_report_at = Nothing
-                    i_report_source_name = Nothing
-                    i_report_payroll_item = Nothing
-                    i_report_name = Nothing
-                    i_report_amount = Nothing
-                    i_report_account = Nothing
-                    i_report_type = Nothing
-                    i_report_modified = Nothing
-
                     ' Iterate through each row in the report and drill down from the
                     ' report to the need row data.
                     For rowIndex = startColIndex To oRReportDataList.Count - 1
+                        ' Cleared for every row, so a column that is empty on a row is stored
+                        ' empty, not with the value of an earlier row.
+                        i_report_at = Nothing
+                        i_report_source_name = Nothing
+                        i_report_payroll_item = Nothing
+                        i_report_name = Nothing
+                        i_report_amount = Nothing
+                        i_report_account = Nothing
+                        i_report_type = Nothing
+                        i_report_modified = Nothing
                         oRReportData = oRReportDataList.GetAt(rowIndex)
                         If Not oRReportData Is Nothing Then
                             oDataRow = oRReportData.DataRow

@@ -106,7 +106,7 @@ Public Class eFQBI_SendHours
 
 
                 If (dr.GetValue(dr.GetOrdinal("CustomRateType")) = "OnCall") And dr.GetValue(dr.GetOrdinal("EmployeeHours")) = 0 Then
-                    If PIListID <> "na" Then
+                    If dr.GetValue(dr.GetOrdinal("APAccountListID")) <> "na" Then
                         ConvertedVendorBill = ConvertedVendorBill + 1
                         If ConvertedVendorBill = 1 Then
                             VendorListID = dr.GetValue(dr.GetOrdinal("VendorListID"))

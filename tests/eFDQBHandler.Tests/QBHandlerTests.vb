@@ -209,6 +209,23 @@ Public Class QBHandlerTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub SendHoursBillsAnOnCallRowWithoutHours()
+        Dim data As New DataSet
+        Dim hours = HoursTable(data, "ef_qbi_sendhours_get")
+        AddHours(hours, 40, "Dana Ortiz", 0D, Lid(31), #11/16/2026#)
+        hours.Rows(0)("CustomRateType") = "OnCall"
+        Using qb As New QBTestCompany(), service As New DataStandIn(data)
+            Dim send As New eFQBI_SendHours
+            send.QBRequests(Reader("ef_qbi_sendhours_get"), #11/9/2026#, #11/22/2026#)
+
+            Assert.Null(send.ActionCancelled)
+            Dim bill = qb.Entries("Bill").Single(Function(e) e.Element("Memo")?.Value.StartsWith("OnCall from eF:"))
+            Assert.Equal({Lid(50), Lid(3), "1.00"}, {bill.Element("VendorRef").Element("ListID").Value, bill.Element("APAccountRef").Element("ListID").Value,
+                         bill.Element("ItemLineRet").Element("Quantity").Value})
+        End Using
+    End Sub
+
     ''' <summary>Expense rows as ef_qbi_sendexpenses_get gives them: one travel-type-1 row of Dana Ortiz a call.</summary>
     Private Shared Function ExpenseTable(data As DataSet) As DataTable
         Return DataStandIn.Table(data, "ef_qbi_sendexpenses_get", "ExpenseGroupID", GetType(Integer), "EmployeeName", GetType(String),
@@ -385,6 +402,10 @@ Public Class QBHandlerTests
         End With
         DataStandIn.Table(data, "ef_costcenter_get", "CostCenterID", GetType(Integer)).Rows.Add(1)
         Using qb As New QBTestCompany(), service As New DataStandIn(data)
+            ' Lee Chen's payroll row comes with an empty Name column.
+            Dim company = XDocument.Load(qb.File)
+            company.Descendants("DataRow").First(Function(r) r.Element("RowData").@value = "Lee Chen").Elements("ColData").Single(Function(c) c.@colID = "5").@value = Nothing
+            company.Save(qb.File)
             Dim period As New eFQBI_ProcessSchedule With {.SessionStart = #11/1/2026#, .SessionEnd = #11/30/2026#, .UserListID = "U1"}
             period.QBRequests()
 
@@ -397,6 +418,7 @@ Public Class QBHandlerTests
             Assert.All(sent.Values, Sub(x) Assert.Equal("0", x.Root.Element("QBXMLMsgsRs").Elements().Single().@statusCode))
             Dim payroll = CallsTo(service, "ef_qbi_QBPayrollDetail_ins")
             Assert.Equal({"3150.00", "2880.00"}, payroll.Select(Function(p) p("icAmount")))
+            Assert.Equal({"Dana Ortiz", ""}, payroll.Select(Function(p) p("icName")))
             Assert.All(payroll, Sub(p) Assert.Equal({"2026-11-13", "Paycheck", "Direct Labor", "Hourly Regular"}, {p("icDate"), p("icTxnType"), p("icAccount"), p("icPayrollItem")}))
             Dim summary = CallsTo(service, "ef_qbi_accountsummary_ins")
             Assert.Equal({Lid(8) & " REV 20000.00", Lid(11) & " GAE 1500.00"}, summary.Select(Function(p) p("AccountListID") & " " & p("CalcType") & " " & CDec(p("ActualAmount")).ToString("0.00")))
