@@ -180,7 +180,7 @@ Public Class frmSendInvoices
             If QBSendInvoices.ActionCancelled Like "*Could not start QuickBooks*" Then
                 lblStatus.Text = "Could not connect to QuickBooks, ensure your company file is opened. "
                 Exception = New Exception("Could not connect to QuickBooks, ensure your company file is opened. ")
-            ElseIf QBSendInvoices.ActionCancelled Like "Invoice sent" Then
+            ElseIf QBSendInvoices.ActionCancelled Like "Invoice sent*" Then
                 lblStatus.Text = QBSendInvoices.ActionCancelled
                 BillableNotUpdated = True
             ElseIf Not QBSendInvoices.Exception Is Nothing Or Not QBSendInvoices.ActionCancelled Is Nothing Then
@@ -262,6 +262,7 @@ Public Class frmSendInvoices
             lblStatus.Text = "Sending Invoices to QuickBooks..."
             My.Application.DoEvents()
             Dim someToSend As Boolean = False
+            BillableNotUpdated = False
             For Each gridRow As DataGridViewRow In grdInvoices.Rows
 
                 If gridRow.Cells(0).Value = True Then
@@ -293,7 +294,7 @@ Public Class frmSendInvoices
 
             Next
             Me.Cursor = Cursors.Default
-            lblStatus.Text = "Send of invoices complete."
+            lblStatus.Text = If(BillableNotUpdated, "Send of invoices complete.  Billable status sync did NOT complete due to manual changes in QuickBooks, see eF user manual for details. ", "Send of invoices complete.")
             FillGrid()
             My.Application.DoEvents()
 

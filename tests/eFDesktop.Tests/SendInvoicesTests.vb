@@ -76,6 +76,24 @@ Public Class SendInvoicesTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' An invoice whose time entry was changed in QuickBooks is still sent, and so are the ticked
+    ''' invoices after it; the status tells that the billable sync did not complete.
+    ''' </summary>
+    <Fact>
+    Public Sub AnInvoiceWithAChangedTimeEntryDoesNotStopTheSend()
+        Dim data = InvoiceData(Lid(31), "INV-1001", Lid(33), "INV-1002")
+        data.Tables("ef_qbi_sendinvoicetimecard_get").Rows(0)("EditSequence") = "0"
+        Using qb As New QBTestCompany(), service As New DataStandIn(data), dialogs As New Dialogs(), form = ShowScreen("frmSendInvoices")
+            Grid(form).Rows(0).Cells(0).Value = True
+            Grid(form).Rows(1).Cells(0).Value = True
+            Press(form, "btnSend")
+
+            Assert.Equal({"INV-1001", "INV-1002"}, qb.Entries("Invoice").Select(Function(e) e.Element("RefNumber").Value))
+            Assert.StartsWith("Send of invoices complete.  Billable status sync did NOT complete", Ctl(Of Label)(form, "lblStatus").Text)
+        End Using
+    End Sub
+
     ''' <summary>With nothing left to send the screen says so for the company's look-back days.</summary>
     <Fact>
     Public Sub EmptyListTellsTheLookBackDays()
