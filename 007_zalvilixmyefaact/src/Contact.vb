@@ -10,6 +10,25 @@ Public Class Contact
     Inherits Dictionary(Of Integer, ContactItem)
     Public Exception As Exception = Nothing
     Private DT As New DataTable
+    ''' <summary>
+    ''' Dictionary implements ISerializable, so BinaryFormatter needs this constructor to rebuild
+    ''' the object in Clone.
+    ''' </summary>
+    Protected Sub New(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
+        MyBase.New(info, context)
+        For Each e As System.Runtime.Serialization.SerializationEntry In info
+            If e.Name = "DT" Then DT = CType(e.Value, DataTable)
+        Next
+    End Sub
+    ''' <summary>
+    ''' Writes what the base dictionary serializes, plus the data table. The demand limits callers to those allowed
+    ''' to use serialization formatters.
+    ''' </summary>
+    <System.Security.Permissions.SecurityPermission(System.Security.Permissions.SecurityAction.Demand, SerializationFormatter:=True)>
+    Public Overrides Sub GetObjectData(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
+        MyBase.GetObjectData(info, context)
+        info.AddValue("DT", DT)
+    End Sub
     Sub New()
     End Sub
     ''' <summary>
@@ -387,7 +406,7 @@ Public Class ContactItem
 
         P = New zalvilix.sql.Parm
         With P
-            .Name = Me.ContactID
+            .Name = "ContactID"
             .DataType = System.Data.SqlDbType.Int
             .Value = Me.ContactID
         End With : Parms.Add(P)
@@ -405,7 +424,7 @@ Public Class ContactItem
 
         P = New zalvilix.sql.Parm
         With P
-            .Name = Me.ContactID
+            .Name = "ContactID"
             .DataType = System.Data.SqlDbType.Int
             .Value = Me.ContactID
         End With : Parms.Add(P)
@@ -423,6 +442,25 @@ Public Class ContactSecurableItems
     Inherits Dictionary(Of Integer, ContactSecurableItemsItem)
     Public Exception As Exception = Nothing
     Private DT As New DataTable
+    ''' <summary>
+    ''' Dictionary implements ISerializable, so BinaryFormatter needs this constructor to rebuild
+    ''' the object in Clone.
+    ''' </summary>
+    Protected Sub New(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
+        MyBase.New(info, context)
+        For Each e As System.Runtime.Serialization.SerializationEntry In info
+            If e.Name = "DT" Then DT = CType(e.Value, DataTable)
+        Next
+    End Sub
+    ''' <summary>
+    ''' Writes what the base dictionary serializes, plus the data table. The demand limits callers to those allowed
+    ''' to use serialization formatters.
+    ''' </summary>
+    <System.Security.Permissions.SecurityPermission(System.Security.Permissions.SecurityAction.Demand, SerializationFormatter:=True)>
+    Public Overrides Sub GetObjectData(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
+        MyBase.GetObjectData(info, context)
+        info.AddValue("DT", DT)
+    End Sub
     Sub New()
     End Sub
     Sub New(ByVal CommandText As String, ByVal CommandType As System.Data.CommandType, Optional ByRef Parms As zalvilix.sql.Parms = Nothing)
@@ -496,7 +534,7 @@ Public Class ContactSecurableItems
                 While DR2.Read
                     I += 1
                     Dim Item As New ContactSecurableItemsItem(DT, I)
-                    Add(Item.ContactID, Item)
+                    Add(Item.ItemID, Item)
                 End While
             End If
         Catch ex As Exception

@@ -17,6 +17,25 @@ Public Class Coupon
     ''' reordered while items exist.
     ''' </summary>
     Private DT As New DataTable
+    ''' <summary>
+    ''' Dictionary implements ISerializable, so BinaryFormatter needs this constructor to rebuild
+    ''' the object in Clone.
+    ''' </summary>
+    Protected Sub New(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
+        MyBase.New(info, context)
+        For Each e As System.Runtime.Serialization.SerializationEntry In info
+            If e.Name = "DT" Then DT = CType(e.Value, DataTable)
+        Next
+    End Sub
+    ''' <summary>
+    ''' Writes what the base dictionary serializes, plus the data table. The demand limits callers to those allowed
+    ''' to use serialization formatters.
+    ''' </summary>
+    <System.Security.Permissions.SecurityPermission(System.Security.Permissions.SecurityAction.Demand, SerializationFormatter:=True)>
+    Public Overrides Sub GetObjectData(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
+        MyBase.GetObjectData(info, context)
+        info.AddValue("DT", DT)
+    End Sub
     Public Sub New()
         MyBase.New()
     End Sub

@@ -113,6 +113,27 @@ Public Class MyefaactTests
     End Sub
 
     <Fact>
+    Public Sub ClonedContactKeepsItsRowsSecurableItemsAndCoupons()
+        Dim Items As New ContactSecurableItems
+        Dim ItemRows As DataTable = Items.GetDataTable
+        ItemRows.Columns.Add("ContactID", GetType(Integer)) : ItemRows.Columns.Add("ItemID", GetType(Integer))
+        ItemRows.Rows.Add(5, 8) : ItemRows.Rows.Add(5, 9)
+        Items.Add(8, New ContactSecurableItemsItem(ItemRows, 0)) : Items.Add(9, New ContactSecurableItemsItem(ItemRows, 1))
+        Dim Coupons As New Coupon
+        CType(Coupons.GetDataTable, DataTable).Columns.Add("CouponID", GetType(Integer))
+        Dim Contacts As New Contact
+        Dim ContactRows As DataTable = Contacts.GetDataTable
+        ContactRows.Columns.Add("ContactID", GetType(Integer)) : ContactRows.Rows.Add(5)
+        Contacts.Add(5, New ContactItem(ContactRows, 0) With {.tblContactSecurableItems = Items, .tblCoupon = Coupons})
+
+        Dim Copy As Contact = Contacts.Clone()
+        Assert.Equal(1, CType(Copy.GetDataTable, DataTable).Rows.Count)
+        Assert.Equal(2, CType(Copy(5).tblContactSecurableItems.GetDataTable, DataTable).Rows.Count)
+        Assert.Equal(9, Copy(5).tblContactSecurableItems(9).ItemID)
+        Assert.Equal("CouponID", CType(Copy(5).tblCoupon.GetDataTable, DataTable).Columns(0).ColumnName)
+    End Sub
+
+    <Fact>
     Public Sub ClonedSupportQueueKeepsItsRows()
         Dim Queue As New tblSupportQueue
         Dim Item As tblSupportQueueItem = Queue.NewItem()
