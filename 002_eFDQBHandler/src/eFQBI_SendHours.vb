@@ -86,7 +86,6 @@ Public Class eFQBI_SendHours
                 BillAfterHours = False
             End If
 
-            Dim PIListID As String = "na" 'force vendor vaildation to occur
             Dim VendorListID As String = Nothing
             Dim ConvertedVendorBill As Integer = 0
             Dim TXNID As String

@@ -21,7 +21,6 @@ Public Class frmSendInvoices
     Public WithEvents QBSendInvoices As New eFQBI_SendInvoices
     Public MyBackDays As String = "90"
     Private BillableNotUpdated As Boolean = False
-    Private BillableNotUpdatedOverall As Boolean = False
 
     Private Sub frmSendInvoices_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
@@ -275,11 +274,6 @@ Public Class frmSendInvoices
                     SubSendInvoicestoQB(CustJobListID, ARAccountListID, strInvoiceNbr, SessionID, InvoiceEnd)
                     If Not Exception Is Nothing Then
 
-                        ' An "Invoice sent..." message means QuickBooks took the invoice but the
-                        ' billable sync did not finish.
-                        If Exception.Message Like "Invoice sent*" Then
-                            BillableNotUpdatedOverall = True
-                        End If
                         ' Rows after this one are not attempted; rows already sent had their tick
                         ' cleared.
                         Throw Exception
@@ -301,14 +295,8 @@ Public Class frmSendInvoices
         Catch ex As Exception
 
             Me.Cursor = Cursors.Default
-            ' Nothing shown resets this flag, so once set it stays set for the life of the form.
-            If BillableNotUpdatedOverall = True Then
-                lblStatus.Text = "Send of invoices complete.  Billable status sync did NOT complete due to manual changes in QuickBooks, see eF user manual for details. "
-            Else
-                lblStatus.Text = "Invoice to QuickBooks - Unsuccessful"
-            End If
+            lblStatus.Text = "Invoice to QuickBooks - Unsuccessful"
             SubErrHandler(ex.Message, 0, ex.Source, "", MessageBoxIcon.Error, True, True)
-            If BillableNotUpdatedOverall = True Then FillGrid()
         End Try
     End Sub
 
