@@ -16,9 +16,7 @@ Public Class Contact
     ''' </summary>
     Protected Sub New(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
         MyBase.New(info, context)
-        For Each e As System.Runtime.Serialization.SerializationEntry In info
-            If e.Name = "DT" Then DT = CType(e.Value, DataTable)
-        Next
+        DT = CType(info.GetValue("DT", GetType(DataTable)), DataTable)
     End Sub
     ''' <summary>
     ''' Writes what the base dictionary serializes, plus the data table. The demand limits callers to those allowed
@@ -448,9 +446,7 @@ Public Class ContactSecurableItems
     ''' </summary>
     Protected Sub New(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
         MyBase.New(info, context)
-        For Each e As System.Runtime.Serialization.SerializationEntry In info
-            If e.Name = "DT" Then DT = CType(e.Value, DataTable)
-        Next
+        DT = CType(info.GetValue("DT", GetType(DataTable)), DataTable)
     End Sub
     ''' <summary>
     ''' Writes what the base dictionary serializes, plus the data table. The demand limits callers to those allowed
